@@ -10,6 +10,7 @@ Public Class frmCustMsgBox
         none
         Critical
         Exclamation
+        Information
     End Enum
 
     Private textDetailStart As String = ""

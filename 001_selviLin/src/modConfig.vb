@@ -333,7 +333,7 @@ Public Module modConfig
 		Dim split() As String
 		i = 0
 		For Each cfgMember In ConfigValues.Keys
-			split = (cfgMember.Split("#", 2))
+			split = (cfgMember.Split(New Char() {"#"c}, 2))
 			If split(0) = _key.ToLower Then
 				cfgMembers(i) = split(1)
 				i = i + 1
@@ -394,7 +394,7 @@ Public Module modConfig
 		Dim logVal As String = _val
 		' Only the key name is compared here, so the password is masked for every item.
 		If _key.ToLower = "mailinpassword" Then logVal = "***"
-		logMsg(logSeverity.sevFlow, logClass.classAssignment, "setConfigValue " & ConfigSourceAct & "/" & _key & "/" & _item & ": " & logVal)
+		logMsg(logSeverity.sevTest, logClass.classConfig, "setConfigValue " & ConfigSourceAct & "/" & _key & "/" & _item & ": " & logVal)
 
 		' The value is normalized before the old entry is removed, so an invalid ID leaves the
 		' previous value in place. A failed Boolean or Integer conversion further down aborts

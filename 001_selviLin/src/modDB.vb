@@ -189,7 +189,7 @@ Public Module modDB
 
 
     '---------------------------------------------------------------------------------------------
-    Public Function selectRows(ByVal _table As String, ByVal _where As String, ByVal _fields As String, ByVal _order As String, Optional ByVal _reasonText As String = "") As DataTable
+    Public Function selectRows(ByVal _table As String, Optional ByVal _where As String = "", Optional ByVal _fields As String = "", Optional ByVal _order As String = "", Optional ByVal _reasonText As String = "") As DataTable
         'Takes a SQL Statement and a client-ID returns the selected rows (or all rows with empty SQL-String.
         Dim mainTab As String = getMainTable(_table)
         Dim meta As TableMeta = getMetaData(mainTab)

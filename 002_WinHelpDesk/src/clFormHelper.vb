@@ -445,7 +445,7 @@ Friend Class clFormHelper
                                ByVal e As System.Data.DataColumnChangeEventArgs)
         Dim myEx As New Exception
 
-        logMsg(logSeverity.Write, logClass.errors, _
+        logMsg(logSeverity.sevInfo, logClass.classNone, _
                     resGetString("#colChange") & tableName & _
                     resGetString("#column") & e.Column.ColumnName & _
                     resGetString("#propose") & e.ProposedValue)
@@ -469,8 +469,8 @@ Friend Class clFormHelper
             Catch ex As Exception
                 myEx = ex
                 MsgBox2Level(resGetString("#errorHelperColumn"))
-                logMsg(logSeverity.Warnings, _
-                       logClass.errors, _
+                logMsg(logSeverity.sevWarning, _
+                       logClass.classNone, _
                        resGetString("#errorHelperColumn") & _
                        resGetString("#value") & e.ProposedValue & _
                        resGetString("#row") & myGrid.CurrentRowIndex)
@@ -842,8 +842,8 @@ Friend Class clFormHelper
             ElseIf iForce = 0 Then
                 Return getDefaultNr(frm, _defVal)
             ElseIf iForce < 0 Then
-                logMsg(logSeverity.Errors, _
-                                 logClass.errors, _
+                logMsg(logSeverity.sevError, _
+                                 logClass.classNone, _
                                  resGetString("#errorConfigForceDoer"))
             End If
         Else
@@ -882,8 +882,8 @@ Friend Class clFormHelper
             ElseIf iForce = 0 Then
                 Return ""
             ElseIf iForce < 0 Then
-                logMsg(logSeverity.Errors, _
-                                 logClass.errors, _
+                logMsg(logSeverity.sevError, _
+                                 logClass.classNone, _
                                  resGetString("#errorConfigDefaultDoer"))
             End If
         Else
@@ -903,7 +903,7 @@ Friend Class clFormHelper
             Return taskTbl.Rows(taskTbl.Rows.Count - 1)
         Else
             MsgBox2Level(resGetString("#errorReloadTskDetail"))
-            logMsg(logSeverity.Errors, logClass.errors, resGetString("#errorReloadTskDetailLogMsg"))
+            logMsg(logSeverity.sevError, logClass.classNone, resGetString("#errorReloadTskDetailLogMsg"))
             Throw New Exception
         End If
     End Function

@@ -8,7 +8,7 @@ Public Class frmChangeClient
 
         'Dieser Aufruf ist für den Windows Form-Designer erforderlich.
         InitializeComponent()
-        logMsg(logSeverity.INFO, logClass.FORMS, resGetString("#loadChangeClient"))
+        logMsg(logSeverity.sevInfo, logClass.classGUI, resGetString("#loadChangeClient"))
 
         'Fügen Sie Code nach dem Aufruf von InitializeComponent hinzu
         Me.initTest()
@@ -28,7 +28,7 @@ Public Class frmChangeClient
         ' expect an exception from New.
         If Me.cmbChangeClient.SelectedItem Is Nothing Then
             MsgBox2Level(resGetString("#errorActualClient"))
-            logMsg(logSeverity.ERR, logClass.DB, resGetString("#errorActualClient"))
+            logMsg(logSeverity.sevError, logClass.classDB, resGetString("#errorActualClient"))
             Me.Dispose(True)
             Throw New Exception
         End If
@@ -37,7 +37,7 @@ Public Class frmChangeClient
     Private myHashtable As Hashtable
 
     Private Sub frmChangeClient_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        logMsg(logSeverity.INFO, logClass.FORMS, resGetString("#closeChangeClient", Nothing, Nothing, Nothing, Nothing, Nothing))
+        logMsg(logSeverity.sevInfo, logClass.classGUI, resGetString("#closeChangeClient", Nothing, Nothing, Nothing, Nothing, Nothing))
         clTestDriver.removeForm(Me)
     End Sub
 

@@ -25,12 +25,12 @@ Public Class frmClient
     End Sub
     Private myContext As frmContextMenu
     Private Sub closingForm(ByVal sender As Object, ByVal e As System.EventArgs)
-        logMsg(logSeverity.INFO, logClass.FORMS, resGetString("#closefrmClient", Nothing, Nothing, Nothing, Nothing, Nothing))
+        logMsg(logSeverity.sevInfo, logClass.classGUI, resGetString("#closefrmClient", Nothing, Nothing, Nothing, Nothing, Nothing))
         clTestDriver.removeForm(Me)
     End Sub
     Private Sub frmClient_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.Icon = appIcon()
-        logMsg(logSeverity.INFO, logClass.FORMS, resGetString("#loadfrmClient", Nothing, Nothing, Nothing, Nothing, Nothing))
+        Me.Icon = appIcon
+        logMsg(logSeverity.sevInfo, logClass.classGUI, resGetString("#loadfrmClient", Nothing, Nothing, Nothing, Nothing, Nothing))
         ' Select-Statement für Grid zusammenbauen
         Dim dtClient As DataTable = selectRows("Client", "", "", "cltShort", "")
         ' A row left without cltShort is rejected by the table when the edit is committed.

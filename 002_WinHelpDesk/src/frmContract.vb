@@ -46,7 +46,7 @@ Partial Public Class frmContract
     End Sub
 
     Private Sub frmContract_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        logMsg(logSeverity.low_info, logClass.INI, resGetString("#closefrmContract", Nothing, Nothing, Nothing, Nothing, Nothing))
+        logMsg(logSeverity.sevTest, logClass.classConfig, resGetString("#closefrmContract", Nothing, Nothing, Nothing, Nothing, Nothing))
         ' Pairs with addForm in initTest, which runs on Load.
         clTestDriver.removeForm(Me)
     End Sub
@@ -56,7 +56,7 @@ Partial Public Class frmContract
 
         initTest()  ' this function handles everything related to the internal test of this form.
 
-        logMsg(logSeverity.low_info, logClass.INI, resGetString("#loadfrmContract", Nothing, Nothing, Nothing, Nothing, Nothing))
+        logMsg(logSeverity.sevTest, logClass.classConfig, resGetString("#loadfrmContract", Nothing, Nothing, Nothing, Nothing, Nothing))
         ' Single quotes in the customer number are doubled so they cannot end the filter literal
         ' early, e.g. O'Neil becomes O''Neil.
         Dim myTable As DataTable = selectRows("Contract", "cctCustomerID = '" + Replace(customerNr, "'", "''") + "'", "", "cctShort", "")

@@ -1,4 +1,4 @@
-Imports selviLin.clFormHelper
+Imports WinHelpDesk.clFormHelper
 Imports selviLin.modDB
 Imports selviLin.modAbortApp
 
@@ -12,7 +12,7 @@ Public Class frmCustomer
     Inherits System.Windows.Forms.Form
 
     Private myCon As frmContextMenu
-    Private frmHelper As selviLin.clFormHelper = Nothing
+    Private frmHelper As clFormHelper = Nothing
     Private ctrlKeyPress As Boolean
 
 #Region " Windows Form Designer generated code "

@@ -33,7 +33,7 @@ Public Class frmEmployee
 
 	Private Sub frmEmployee_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-		logMsg(logSeverity.Info_, logClass.Trace_, resGetString("#closefrmEmployee"))
+		logMsg(logSeverity.sevInfo, logClass.classGUI, resGetString("#closefrmEmployee"))
 		clTestDriver.removeForm(Me)
 
 	End Sub
@@ -56,7 +56,7 @@ Public Class frmEmployee
 			AbortApp("#licLicenceProblem", e1.Message)
 		End Try
 
-		logMsg(logSeverity.Info_, logClass.Trace_, resGetString("#loadfrmEmployee"))
+		logMsg(logSeverity.sevInfo, logClass.classGUI, resGetString("#loadfrmEmployee"))
 
 		Dim dt As DataTable = selectRows("Employee", , , "empShort")
 		' A new row left without a short name is refused by the table itself before anything is

@@ -63,8 +63,8 @@ Partial Class frmTaskDetail
     Friend WithEvents btnOk As System.Windows.Forms.Button
     Friend WithEvents lbl_Problem As System.Windows.Forms.Label
     Friend WithEvents btn_Help As System.Windows.Forms.Button
-    Friend WithEvents txtbox_Solution As klvRTF.klvRTF
-    Friend WithEvents txtbox_Problem As klvRTF.klvRTF
+    Friend WithEvents txtbox_Solution As calratorRTF.calratorRTF
+    Friend WithEvents txtbox_Problem As calratorRTF.calratorRTF
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.HelpProvider1 = New System.Windows.Forms.HelpProvider
         Me.txt_TargetDate = New System.Windows.Forms.TextBox
@@ -112,8 +112,8 @@ Partial Class frmTaskDetail
         Me.btnCancel = New System.Windows.Forms.Button
         Me.lbl_Problem = New System.Windows.Forms.Label
         Me.btn_Help = New System.Windows.Forms.Button
-        Me.txtbox_Solution = New klvRTF.klvRTF
-        Me.txtbox_Problem = New klvRTF.klvRTF
+        Me.txtbox_Solution = New calratorRTF.calratorRTF
+        Me.txtbox_Problem = New calratorRTF.calratorRTF
         Me.workUnitGroup.SuspendLayout()
         CType(Me.grd_WorkUnit, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.grpMainTsk.SuspendLayout()

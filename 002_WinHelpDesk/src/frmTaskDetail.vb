@@ -38,7 +38,7 @@ Public Class frmTaskDetail
 
         'Add any initialization after the InitializeComponent() call
 
-        Call logMsg(logSeverity.dbgDebug, LogClass.testDriver, resGetString("#loadfrmTaskDetail", Nothing, Nothing, Nothing, Nothing, Nothing))
+        Call logMsg(logSeverity.sevTest, LogClass.classTest, resGetString("#loadfrmTaskDetail", Nothing, Nothing, Nothing, Nothing, Nothing))
 
         newMainInit()
 
@@ -74,7 +74,7 @@ Public Class frmTaskDetail
 
         'Add any initialization after the InitializeComponent() call
 
-        Call logMsg(logSeverity.dbgDebug, LogClass.testDriver, resGetString("#loadfrmTaskDetail", Nothing, Nothing, Nothing, Nothing, Nothing))
+        Call logMsg(logSeverity.sevTest, LogClass.classTest, resGetString("#loadfrmTaskDetail", Nothing, Nothing, Nothing, Nothing, Nothing))
 
         exsistingInit(myRow)
 
@@ -102,7 +102,7 @@ Public Class frmTaskDetail
 
         'Add any initialization after the InitializeComponent() call
 
-        Call logMsg(logSeverity.dbgDebug, LogClass.testDriver, resGetString("#loadfrmTaskDetail", Nothing, Nothing, Nothing, Nothing, Nothing))
+        Call logMsg(logSeverity.sevTest, LogClass.classTest, resGetString("#loadfrmTaskDetail", Nothing, Nothing, Nothing, Nothing, Nothing))
 
         ' subTskInit always ends with newTask and newSubTask True, so the form opens as an unsaved
         ' sub-ticket of taskID. _newSubTask only gates the btn_wuNew step below.
@@ -299,7 +299,7 @@ Public Class frmTaskDetail
         ' With zero rows the loop does nothing, and supervisor, customer, contract and revision
         ' keep their earlier values.
         If dt.Rows.Count > 1 Or dt.Rows.Count < 0 Then
-            logMsg(logSeverity.dbgError, LogClass.general, _
+            logMsg(logSeverity.sevError, LogClass.classNone, _
             "Error while getting values from MainTaskInfo. More/Less then one Record found")
         Else
             For Each r2 In dt.Rows
@@ -373,7 +373,7 @@ Public Class frmTaskDetail
         frmHelper = New clFormHelper(Me, "frmTaskDetail", grd_WorkUnit, "WorkUnit")
 
         If dt.Rows.Count > 1 Or dt.Rows.Count < 0 Then
-            logMsg(logSeverity.dbgError, LogClass.general, _
+            logMsg(logSeverity.sevError, LogClass.classNone, _
             resGetString("#errorGettingMainTaskInfo", Nothing, Nothing, Nothing, Nothing, Nothing))
         Else
             For Each r2 In dt.Rows
@@ -527,7 +527,7 @@ Public Class frmTaskDetail
 #Region "Load, Closing, Apply, Cancel"
 
     Private Sub frmTaskDetail_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Call logMsg(logSeverity.dbgDebug, LogClass.testDriver, resGetString("#closefrmTaskDetail", Nothing, Nothing, Nothing, Nothing, Nothing))
+        Call logMsg(logSeverity.sevTest, LogClass.classTest, resGetString("#closefrmTaskDetail", Nothing, Nothing, Nothing, Nothing, Nothing))
         Call removeForm(Me)
     End Sub
 

@@ -12,7 +12,7 @@ Public Class frmTaskList
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
-        logMsg(logSeverity.Debug, logClass.sub_Enter_Leave, resGetString("#loadfrmTaskList", Nothing, Nothing, Nothing, Nothing, Nothing))
+        logMsg(logSeverity.sevTest, logClass.classGUI, resGetString("#loadfrmTaskList", Nothing, Nothing, Nothing, Nothing, Nothing))
         'Add any initialization after the InitializeComponent() call
         Call Me.initForm()
     End Sub
@@ -22,7 +22,7 @@ Public Class frmTaskList
     ''' frmHelper is created only in choiceSelect_SelectedIndexChanged and btnRefresh_Click.
     ''' </summary>
     Private frmHelper As clFormHelper = Nothing
-    Private licMgr As klvLicMgr
+    Private licMgr As calratorLicMgr
     Private tempLicenceExpired As Boolean = False
 
     Private Sub initForm()
@@ -264,7 +264,7 @@ Public Class frmTaskList
     End Sub
 
     Private Sub handleOsUser(ByVal _osUserName As String)
-        logMsg(logSeverity.Debug, logClass.Diagnostic, "handle OsUser: " & _osUserName)
+        logMsg(logSeverity.sevTest, logClass.classTest, "handle OsUser: " & _osUserName)
         Dim myDt As DataTable
         myDt = selectRows("Employee", "empNTuser = '" & Replace(_osUserName, "'", "''") & "'", "", "", "")
         ' Exactly one Employee row must match. Zero or several matching rows abort the
@@ -295,7 +295,7 @@ Public Class frmTaskList
         Me.Icon = appIcon
 
         Try
-            Dim licMgr As klvLicMgr = New klvLicMgr(appNameLic, appVersion)
+            Dim licMgr As calratorLicMgr = New calratorLicMgr(appNameLic, appVersion)
             Dim myKey As String() = (licMgr.findAppKey)
             If myKey Is Nothing Then
                 Dim temLic As Hashtable = licMgr.getAndStoreTempLic
@@ -326,7 +326,7 @@ Public Class frmTaskList
     End Sub
 
     Private Sub frmTaskList_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        logMsg(logSeverity.Debug, logClass.sub_Enter_Leave, resGetString("#closefrmTaskList", Nothing, Nothing, Nothing, Nothing, Nothing))
+        logMsg(logSeverity.sevTest, logClass.classGUI, resGetString("#closefrmTaskList", Nothing, Nothing, Nothing, Nothing, Nothing))
         clTestDriver.removeForm(Me)
     End Sub
 

@@ -31,7 +31,7 @@ Partial Class frmTaskTree
 
     Private Sub myInit(ByVal _dataGrid As DataGrid)
         initTest()
-        logMsg(logSeverity.INFO, logClass.GUI, resGetString("#loadfrmTaskTree", Nothing, Nothing, Nothing, Nothing, Nothing))
+        logMsg(logSeverity.sevInfo, logClass.classGUI, resGetString("#loadfrmTaskTree", Nothing, Nothing, Nothing, Nothing, Nothing))
 
         If myGrid Is Nothing Then myGrid = _dataGrid
 
@@ -102,8 +102,8 @@ Partial Class frmTaskTree
 
     End Sub
     Private Sub frmTaskTree_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
-        logMsg(logSeverity.INFO, logClass.GUI, "frmTaskTree: Closing")
-        removeForm(Me)
+        logMsg(logSeverity.sevInfo, logClass.classGUI, "frmTaskTree: Closing")
+        clTestDriver.removeForm(Me)
     End Sub
 
     Private Sub TreeView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TreeView1.DoubleClick
@@ -147,7 +147,7 @@ Partial Class frmTaskTree
     End Function
 
     Public Sub initTest()
-        addForm(Me)
+        clTestDriver.addForm(Me)
     End Sub
 
 End Class

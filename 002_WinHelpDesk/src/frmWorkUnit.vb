@@ -148,7 +148,7 @@ Public Class frmWorkUnit
 
             Catch ex As AppExceptionRowChangedInMeantime
                 'Show Error
-                MsgBox2Level(resGetString("#errorDbRevision", Nothing, Nothing, Nothing, Nothing, Nothing), "", Nothing, frmCustMsgBox.Severity.Info)
+                MsgBox2Level(resGetString("#errorDbRevision", Nothing, Nothing, Nothing, Nothing, Nothing), "", Nothing, frmCustMsgBox.Severity.Information)
             End Try
         End If
 

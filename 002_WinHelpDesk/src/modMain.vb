@@ -8,7 +8,7 @@ Module modMain
     Public licName As String = ""
     Public licDaysToRun As String = ""
     Public licTempLicenceExpired As Boolean = False
-    Public appNameLic As String = "klvHelp"
+    Public appNameLic As String = "calratorHelp"
     Public appNameShow As String = "WinHelpDesk"
     Public appVersion As String = "v1.0"
     Public betaVersion As Boolean = False
@@ -27,7 +27,7 @@ Module modMain
 
             modResource.resInitialize() ' One time load of resource tables.
 
-            modLogger.logMsg(modLogger.logSeverity.Info, modLogger.logClass.General, _
+            modLogger.logMsg(modLogger.logSeverity.sevInfo, modLogger.logClass.classNone, _
                 String.Concat("klvHelp: Start ~", Format(Now(), "yyyyMMdd HHmmss.fff"), " [", String.Join(" ", Environment.GetCommandLineArgs), "]"))
 
             ' --- Licences ---
@@ -57,14 +57,14 @@ Module modMain
                 "Main: " & ex.Message, Nothing, Nothing, Nothing, Nothing)
         End Try
         ' This sits after the Try, so it is also reached when the Catch handles an error.
-        modLogger.logMsg(modLogger.logSeverity.Info, modLogger.logClass.General, _
+        modLogger.logMsg(modLogger.logSeverity.sevInfo, modLogger.logClass.classNone, _
             "klvHelp: End ~" & Format(Now(), "yyyyMMdd HHmmss.fff"))
         ' Returns 0 even after a caught failure.
         Return 0
     End Function
     Public Sub initLicence()
         Try
-            Dim mLic As klvLicMgr = New klvLicMgr(appNameLic, appVersion)
+            Dim mLic As calratorLicMgr = New calratorLicMgr(appNameLic, appVersion)
             Dim Lic As Hashtable
             Dim licAK() As String = mLic.findAppKey
             ' No stored key: a temporary licence is used, so licName stays empty and only
