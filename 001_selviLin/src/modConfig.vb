@@ -21,7 +21,7 @@ Public Module modConfig
         Dim callerAssembly As [Assembly] = [Assembly].GetCallingAssembly()
         ' Keeps the folder of the calling assembly without the trailing backslash. For example,
         ' "D:\tool\run.exe" gives "D:\tool".
-        Dim callerPath As String = callerAssembly.Location.Substring(0, callerAssembly.Location.LastIndexOf("\"c))
+        Dim callerPath As String = IO.Path.GetDirectoryName(callerAssembly.Location)
         ' InstallPath must be set before any load, because the external and user file paths and
         ' the default DbJetPath are built from it.
         setConfigValue("InstallPath", "", callerPath)
