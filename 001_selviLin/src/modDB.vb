@@ -514,11 +514,11 @@ Public Module modDB
         Dim myradix As String = "1"
 
         Dim enCompare(4) As Integer ' Array of 5 key numbers (placeholder values)
-        enCompare(0) = 0
-        enCompare(1) = 0
-        enCompare(2) = 0
-        enCompare(3) = 0
-        enCompare(4) = 0
+        enCompare(0) = 155
+        enCompare(1) = 244
+        enCompare(2) = 88
+        enCompare(3) = 22
+        enCompare(4) = 149
 
         Dim i As Integer
         Dim myChar As Integer

@@ -1,0 +1,111 @@
+Imports System.IO
+
+''' <summary>
+''' Test helpers. Run as a program (Tests.exe SCENARIO [switches]) it is the child process of the
+''' tests whose module state (settings, database, switches) must start afresh.
+''' </summary>
+Public Module Harness
+
+    Public ReadOnly BinDir As String = AppDomain.CurrentDomain.BaseDirectory
+    Private started As Boolean = False
+
+    Public Function Main(ByVal args() As String) As Integer
+        ' Each message box is answered, and its text printed, so no run waits for a person.
+        AnswerAll(Of frmCustMsgBox)(Sub(f) Console.WriteLine("BOX: " & f.txtTextMain.Text))
+        Select Case args(0)
+            Case "main"
+                Return modMain.Main(args)
+            Case "behind"
+                StartBehindLicence(False)
+                If modCmdlTestflags.enabled_Tauto Then clTestDriver.Start(modCmdlTestflags.TautoCmdIn, modCmdlTestflags.TautoCmdOut)
+                Dim frmMain As New frmTaskList
+                frmMain.ShowDialog()
+                If modCmdlTestflags.enabled_TdmpDBe Then modDB.testDumpDB("MainEnd", "E")
+                modDB.closeDB()
+                modConfig.userCfgWrite()
+                Return 0
+        End Select
+        Return 2
+    End Function
+
+    ''' <summary>
+    ''' Does what modMain.Main does after initLicence (shared/NOTES.md), once a process. In the
+    ''' tests' own process the database and the user settings start empty.
+    ''' </summary>
+    Public Sub StartBehindLicence(Optional ByVal fresh As Boolean = True)
+        If started Then Return
+        started = True
+        If fresh Then
+            File.Delete(Path.Combine(BinDir, "WinHelpDesk.mdb"))
+            File.Delete(Path.Combine(BinDir, Environment.UserName & ".xml"))
+        End If
+        modConfig.initConfig()
+        modConfig.languageSet()
+        modResource.resInitialize()
+        modDB.initDB()
+    End Sub
+
+    ''' <summary>Runs handler on every form of type T that opens from now on.</summary>
+    Public Function AnswerAll(Of T As Form)(ByVal handler As Action(Of T)) As Timer
+        Dim done As New List(Of Form)
+        Dim tick As New Timer With {.Interval = 100}
+        AddHandler tick.Tick, Sub()
+                                  For Each f As Form In Application.OpenForms
+                                      If TypeOf f Is T AndAlso f.Visible AndAlso Not done.Contains(f) Then
+                                          done.Add(f)
+                                          handler(CType(CObj(f), T))
+                                          If TypeOf f Is frmCustMsgBox Then f.Close()
+                                          Exit For
+                                      End If
+                                  Next
+                              End Sub
+        tick.Start()
+        Return tick
+    End Function
+
+    ''' <summary>Runs handler on the next form of type T that opens, once.</summary>
+    Public Sub AnswerNext(Of T As Form)(ByVal handler As Action(Of T))
+        Dim tick As Timer = Nothing
+        tick = AnswerAll(Of T)(Sub(f)
+                                   tick.Stop()
+                                   handler(f)
+                               End Sub)
+    End Sub
+
+    ''' <summary>Collects the main texts of the message boxes that open from now on, closing each.</summary>
+    Public Function CollectBoxes() As List(Of String)
+        Dim texts As New List(Of String)
+        AnswerAll(Of frmCustMsgBox)(Sub(f) texts.Add(f.txtTextMain.Text))
+        Return texts
+    End Function
+
+    ''' <summary>
+    ''' Copies the built program into a folder of its own, runs Tests.exe there with args and
+    ''' returns its exit code; output gets what it printed.
+    ''' </summary>
+    Public Function RunChild(ByVal dir As String, ByRef output As String, ByVal ParamArray args() As String) As Integer
+        Directory.CreateDirectory(dir)
+        For Each f As String In Directory.GetFiles(BinDir)
+            Dim name As String = Path.GetFileName(f)
+            If Not (name.EndsWith(".mdb") OrElse name = Environment.UserName & ".xml" OrElse name.EndsWith(".to")) AndAlso Not File.Exists(Path.Combine(dir, name)) Then
+                File.Copy(f, Path.Combine(dir, name))
+            End If
+        Next
+        Dim psi As New ProcessStartInfo("mono", "Tests.exe " & String.Join(" ", args))
+        psi.WorkingDirectory = dir
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        Using p As Process = Process.Start(psi)
+            output = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return p.ExitCode
+        End Using
+    End Function
+
+    Public Function NewDir(ByVal name As String) As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "whd-" & name & "-" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(dir)
+        Return dir
+    End Function
+
+End Module
