@@ -13,6 +13,28 @@ Public Module Harness
         ' Each message box is answered, and its text printed, so no run waits for a person.
         AnswerAll(Of frmCustMsgBox)(Sub(f) Console.WriteLine("BOX: " & f.txtTextMain.Text))
         Select Case args(0)
+            Case "licopt"
+                For Each opt As String In New String() {"False", "True"}
+                    Dim lic As New Hashtable
+                    lic("optClientHandling") = opt
+                    Try
+                        modConfig.licenceKeyCfgLoad(lic)
+                        Console.WriteLine("with option: ok")
+                    Catch ex As AppException
+                        Console.WriteLine("without option: " & ex.Message)
+                    End Try
+                Next
+                Return 0
+            Case "usercfg"
+                If modConfig.checkConfigExists("screenPosX") Then
+                    Console.WriteLine("read: " & getConfigInt("screenPosX") & "/" & getConfigInt("columnWidth", "frmX.Col") & "/" & getConfigStr("lastEmployeeShort"))
+                Else
+                    setConfigValue("screenPosX", "", "123")
+                    setConfigValue("columnWidth", "frmX.Col", "77")
+                    setConfigValue("lastEmployeeShort", "", "abc")
+                    modConfig.userCfgWrite()
+                End If
+                Return 0
             Case "main"
                 Return modMain.Main(args)
             Case "behind"
