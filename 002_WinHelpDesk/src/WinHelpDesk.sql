@@ -1,7 +1,7 @@
 CREATE TABLE Client (cltClientID TEXT PRIMARY KEY, cltRev INTEGER, cltShort TEXT, cltName TEXT);
 CREATE TABLE Customer (cusCustomerID TEXT PRIMARY KEY, cusRev INTEGER, cusShort TEXT, cusName TEXT);
 CREATE TABLE Employee (empEmployeeID TEXT PRIMARY KEY, empRev INTEGER, empShort TEXT, empName TEXT, empNTuser TEXT, empPw TEXT,
-  empIsAdmin BIT NOT NULL DEFAULT 0, empIsSupervisor BIT NOT NULL DEFAULT 0);
+  empIsAdmin BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0, empIsSupervisor BIT NOT NULL ON CONFLICT REPLACE DEFAULT 0);
 CREATE TABLE Contract (cctContractID TEXT PRIMARY KEY, cctRev INTEGER, cctShort TEXT, cctDescription TEXT, cctCustomerID TEXT);
 CREATE TABLE Task (tskTaskID TEXT PRIMARY KEY, tskRev INTEGER, tskTaskIDSuper TEXT, tskTaskIDMain TEXT, tskStatus TEXT,
   tskEmployeeIDDoer TEXT, tskShort TEXT, tskTextIDProblem TEXT, tskTextIDSolution TEXT, tskPriority INTEGER,
