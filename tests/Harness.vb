@@ -40,7 +40,7 @@ Public Module Harness
             Case "behind"
                 StartBehindLicence(False)
                 If modCmdlTestflags.enabled_Tauto Then clTestDriver.Start(modCmdlTestflags.TautoCmdIn, modCmdlTestflags.TautoCmdOut)
-                Dim frmMain As New frmTaskList
+                Dim frmMain As New TaskListBehindLicence
                 frmMain.ShowDialog()
                 If modCmdlTestflags.enabled_TdmpDBe Then modDB.testDumpDB("MainEnd", "E")
                 modDB.closeDB()
@@ -96,10 +96,12 @@ Public Module Harness
 
     ''' <summary>Collects the main texts of the message boxes that open from now on, closing each.</summary>
     Public Function CollectBoxes() As List(Of String)
-        Dim texts As New List(Of String)
-        AnswerAll(Of frmCustMsgBox)(Sub(f) texts.Add(f.txtTextMain.Text))
-        Return texts
+        boxTexts.Clear()
+        If boxTimer Is Nothing Then boxTimer = AnswerAll(Of frmCustMsgBox)(Sub(f) boxTexts.Add(f.txtTextMain.Text))
+        Return boxTexts
     End Function
+    Private boxTimer As Timer
+    Private ReadOnly boxTexts As New List(Of String)
 
     ''' <summary>
     ''' Copies the built program into a folder of its own, runs Tests.exe there with args and
@@ -130,4 +132,28 @@ Public Module Harness
         Return dir
     End Function
 
+    ''' <summary>Logs name in at the next login dialog and opens the ticket list.</summary>
+    Public Function OpenTaskList(Optional ByVal name As String = "TestUser", Optional ByVal pw As String = "") As TaskListBehindLicence
+        AnswerNext(Of frmLogin)(Sub(f)
+                                    f.txtName.Text = name
+                                    f.txtPassword.Text = pw
+                                    f.btnOk.PerformClick()
+                                End Sub)
+        Dim lst As New TaskListBehindLicence
+        CType(lst, Form).Show()
+        Return lst
+    End Function
+
 End Module
+
+''' <summary>
+''' The ticket list behind its licence check (shared/NOTES.md): OnLoad does what frmTaskList_Load
+''' does after the check.
+''' </summary>
+Public Class TaskListBehindLicence
+    Inherits frmTaskList
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        Me.Icon = appIcon
+        Me.Text = appNameShow & ": " & resGetString("#licTempLicenceDays", licDaysToRun)
+    End Sub
+End Class

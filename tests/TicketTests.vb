@@ -1,0 +1,108 @@
+Imports System.IO
+
+Public Class TicketTests
+
+    Public Sub New()
+        StartBehindLicence()
+        Dim emp As DataRow = selectRows("Employee", "empShort='TestUser'").Rows(0)
+        setConfigValue("actualEmployeeID", "", CStr(emp("empEmployeeID")))
+        setConfigValue("actualEmployeeShort", "", "TestUser")
+        setConfigValue("actualEmployeeIsAdmin", "", "True")
+        setConfigValue("actualEmployeeIsSupervisor", "", "True")
+    End Sub
+
+    Private Shared Function NewTicket(ByVal title As String, Optional ByVal cus As String = Nothing) As String
+        Dim tsk As String = rowInsert("Task", "tskTaskIDMain, tskStatus, tskShort, tskEmployeeIDDoer, tskDateEntered", "'$id$', 'A', '" & title & "', '" & getConfigStr("actualEmployeeID") & "', date()")
+        rowInsert("MainTaskInfo", "mtiTaskID, mtiCustomerID", "'" & tsk & "', " & If(cus Is Nothing, "NULL", "'" & cus & "'"))
+        Return tsk
+    End Function
+
+    <Fact>
+    Public Sub LoginChecksNameAndPassword()
+        Dim boxes As List(Of String) = CollectBoxes()
+        rowInsert("Employee", "empShort, empPw", "'pwUser', '" & CStr(encodePw1("geheim")) & "'")
+        Using login As New frmLogin
+            CType(login, Form).Show()
+            login.txtName.Text = "nobody"
+            login.btnOk.PerformClick()
+            login.txtName.Text = "pwUser"
+            login.txtPassword.Text = "wrong"
+            login.btnOk.PerformClick()
+            Assert.Equal(New String() {"Unknown employee or wrong password: nobody", "Unknown employee or wrong password: pwUser"}, boxes.ToArray)
+            Assert.Equal(DialogResult.None, login.DialogResult)
+            login.txtPassword.Text = "geheim"
+            login.btnOk.PerformClick()
+            Assert.Equal(DialogResult.OK, login.DialogResult)
+        End Using
+        Assert.Equal("pwUser", getConfigStr("actualEmployeeShort"))
+        Assert.Equal("pwUser", getConfigStr("lastEmployeeShort"))
+    End Sub
+
+    <Fact>
+    Public Sub TicketListShowsTheViewsAndAsksForTheCustomer()
+        Dim cus As String = rowInsert("Customer", "cusShort", "'viewCus'")
+        Dim tsk As String = NewTicket("view ticket", cus)
+        NewTicket("other ticket")
+        Using lst As TaskListBehindLicence = OpenTaskList()
+            Assert.Equal(7, lst.choiceSelect.Items.Count)
+            Assert.Equal("My open tickets", lst.choiceSelect.Text)
+            Assert.True(lst.mnuCustomers.Visible And lst.mnuEmployee.Visible)
+            Assert.False(lst.mnuClients.Visible Or lst.mnuChangeClient.Visible)
+            AnswerNext(Of frmIdSelector)(Sub(f)
+                                             Dim view As DataView = CType(f.grdSelect1.DataSource, DataTable).DefaultView
+                                             For i As Integer = 0 To view.Count - 1
+                                                 If CStr(view(i)("cusShort")) = "viewCus" Then f.grdSelect1.CurrentRowIndex = i
+                                             Next
+                                             f.btnOK.PerformClick()
+                                         End Sub)
+            lst.choiceSelect.SelectedIndex = 3
+            Dim dt As DataTable = CType(lst.grdTaskList.DataSource, DataTable)
+            Assert.Equal(1, dt.Rows.Count)
+            Assert.Equal(tsk, dt.Rows(0)("tskTaskID"))
+            Assert.Equal("Tickets of a customer   [Customer:'viewCus']", lst.choiceSelect.Text)
+            lst.btnOK.PerformClick()
+            Assert.Equal("4customer", getConfigStr("lastTaskOverviewSelect"))
+            Assert.True(checkConfigExists("screenPosX"))
+            Assert.NotEmpty(getConfigItems("columnWidth"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewTicketIsStored()
+        Using frm As New frmTaskDetail
+            CType(frm, Form).Show()
+            frm.txt_Short.Text = "first ticket"
+            frm.txtbox_Problem.Text = "the problem"
+            frm.btnStore.PerformClick()
+            Dim row As DataRow = selectRows("Task", "tskShort='first ticket'", "tskTaskID, tskStatus, tskTaskIDMain, tskTextIDProblem").Rows(0)
+            Assert.Equal(row("tskTaskID"), row("tskTaskIDMain"))
+            Assert.Equal(row("tskTaskID"), frm.txt_Task.Text)
+            Assert.Contains("the problem", longtextRead(CStr(row("tskTextIDProblem"))).Text)
+            Assert.Equal(1, selectRows("MainTaskInfo", "mtiTaskID='" & CStr(row("tskTaskID")) & "'").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FinishNeedsASolutionThenLocksTheTicket()
+        Dim boxes As List(Of String) = CollectBoxes()
+        Dim tsk As String = NewTicket("finish me")
+        Using frm As New frmTaskDetail(tsk)
+            CType(frm, Form).Show()
+            frm.btn_Finish.PerformClick()
+            Assert.Equal("Please enter a solution before finishing the ticket.", boxes.Single)
+            frm.txtbox_Solution.Text = "solved"
+            frm.btn_Finish.PerformClick()
+            frm.btnOk.PerformClick()
+        End Using
+        Dim row As DataRow = selectRows("Task", "tskTaskID='" & tsk & "'", "tskStatus, tskDateFinished, tskTextIDSolution").Rows(0)
+        Assert.Equal("F", row("tskStatus"))
+        Assert.IsType(Of DateTime)(row("tskDateFinished"))
+        Assert.Contains("solved", longtextRead(CStr(row("tskTextIDSolution"))).Text)
+        Using frm As New frmTaskDetail(tsk)
+            CType(frm, Form).Show()
+            Assert.False(frm.txtbox_Solution.Enabled)
+            Assert.False(frm.btn_wuNew.Enabled)
+        End Using
+    End Sub
+
+End Class
