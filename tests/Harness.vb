@@ -139,6 +139,8 @@ Public Module Harness
                                     f.txtPassword.Text = pw
                                     f.btnOk.PerformClick()
                                 End Sub)
+        ' the list opens with the first view, which asks for nothing
+        setConfigValue("lastTaskOverviewSelect", "", "1mine")
         Dim lst As New TaskListBehindLicence
         CType(lst, Form).Show()
         Return lst

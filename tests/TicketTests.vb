@@ -105,4 +105,111 @@ Public Class TicketTests
         End Using
     End Sub
 
+
+    <Fact>
+    Public Sub StatusFollowsTheAssignedDoer()
+        Using frm As New frmTaskDetail
+            CType(frm, Form).Show()
+            frm.txt_Short.Text = "no doer"
+            frm.btnStore.PerformClick()
+            Assert.Equal("-", frm.rowValues.getTskStatus)
+            For i As Integer = 0 To frm.cmb_Employee.Items.Count - 1
+                If frm.cmb_Employee.Items(i).ToString = "TestUser" Then frm.cmb_Employee.SelectedIndex = i
+            Next
+            frm.btnOk.PerformClick()
+            Assert.Equal("A", frm.rowValues.getTskStatus)
+        End Using
+        Dim row As DataRow = selectRows("Task", "tskShort='no doer'", "tskStatus, tskEmployeeIDDoer").Rows(0)
+        Assert.Equal("A", row("tskStatus"))
+        Assert.Equal(getConfigStr("actualEmployeeID"), row("tskEmployeeIDDoer"))
+    End Sub
+
+    <Fact>
+    Public Sub StoreOfAStaleTicketIsRefused()
+        Dim boxes As List(Of String) = CollectBoxes()
+        Dim tsk As String = NewTicket("stale")
+        Using frm As New frmTaskDetail(tsk)
+            CType(frm, Form).Show()
+            rowUpdate("Task", tsk, 1, "tskShort='changed elsewhere'")
+            frm.txt_Short.Text = "mine"
+            frm.btnOk.PerformClick()
+        End Using
+        Assert.Equal("The ticket was changed by someone else in the meantime and is loaded again.", boxes.First)
+        Assert.Equal("changed elsewhere", selectRows("Task", "tskTaskID='" & tsk & "'").Rows(0)("tskShort"))
+    End Sub
+
+    <Fact>
+    Public Sub SubTicketsHangUnderTheirParentInTheTree()
+        Dim main As String = NewTicket("tree main")
+        Using frm As New frmTaskDetail(main)
+            CType(frm, Form).Show()
+            frm.btn_NewSub.PerformClick()
+            frm.txt_Short.Text = "tree sub"
+            frm.btnStore.PerformClick()
+        End Using
+        Dim subId As String = CStr(selectRows("Task", "tskShort='tree sub'").Rows(0)("tskTaskID"))
+        Using frm As New frmTaskDetail(subId, True)
+            CType(frm, Form).Show()
+            frm.txt_Short.Text = "tree subsub"
+            frm.btnOk.PerformClick()
+        End Using
+        Dim subsub As DataRow = selectRows("Task", "tskShort='tree subsub'").Rows(0)
+        Assert.Equal(subId, subsub("tskTaskIDSuper"))
+        Assert.Equal(main, subsub("tskTaskIDMain"))
+        Using lst As TaskListBehindLicence = OpenTaskList()
+            lst.choiceSelect.SelectedIndex = 2
+            GridPosition(lst.grdTaskList, subId, "tskTaskID")
+            Dim opened As String = Nothing
+            AnswerNext(Of frmTaskTree)(Sub(tree)
+                                           Dim root As TreeNode = tree.TreeView1.Nodes(0)
+                                           Assert.Equal("tree main", root.Text)
+                                           Assert.Equal("tree sub", root.Nodes(0).Text)
+                                           Assert.Equal("tree subsub", root.Nodes(0).Nodes(0).Text)
+                                           Assert.Same(root.Nodes(0), tree.TreeView1.SelectedNode)
+                                           tree.TreeView1.SelectedNode = root.Nodes(0).Nodes(0)
+                                           AnswerNext(Of frmTaskDetail)(Sub(d)
+                                                                            opened = d.txt_Task.Text
+                                                                            d.Close()
+                                                                        End Sub)
+                                           tree.btn_Detail.PerformClick()
+                                           tree.Close()
+                                       End Sub)
+            lst.mnu_Tree.PerformClick()
+            Assert.Equal(subsub("tskTaskID"), opened)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WorkUnitsAddUpToTheTicketsWorkTime()
+        Dim tsk As String = NewTicket("work")
+        Using frm As New frmTaskDetail(tsk)
+            CType(frm, Form).Show()
+            For Each minutes As String In New String() {"30", "45"}
+                AnswerNext(Of frmWorkUnit)(Sub(w)
+                                               w.txt_WorkTime.Text = minutes
+                                               w.txt_Title.Text = "unit " & minutes
+                                               w.rtfBox.Text = "did it's work"
+                                               w.btn_Ok.PerformClick()
+                                           End Sub)
+                frm.btn_wuNew.PerformClick()
+            Next
+            Assert.Equal("75", frm.txt_wuTotal.Text)
+            frm.grd_WorkUnit.CurrentRowIndex = 0
+            AnswerNext(Of frmWorkUnit)(Sub(w)
+                                           Assert.Equal("unit 30", w.txt_Title.Text)
+                                           Assert.Equal("did it's work", w.rtfBox.Text.Trim)
+                                           w.txt_WorkTime.Text = "15"
+                                           w.btn_Ok.PerformClick()
+                                       End Sub)
+            frm.btn_wuDetail.PerformClick()
+            Assert.Equal("60", frm.txt_wuTotal.Text)
+            frm.btnOk.PerformClick()
+        End Using
+        Assert.Equal(60L, CLng(selectRows("Task", "tskTaskID='" & tsk & "'").Rows(0)("tskWorkTime")))
+        Dim wun As String = CStr(selectRows("WorkUnit", "wunTaskID='" & tsk & "'", "", "wunWorkUnitID").Rows(0)("wunWorkUnitID"))
+        Using w As New frmWorkUnit(tsk, wun, True)
+            Assert.True(w.txt_WorkTime.ReadOnly And w.rtfBox.ReadOnly)
+        End Using
+    End Sub
+
 End Class
