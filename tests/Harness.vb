@@ -35,6 +35,25 @@ Public Module Harness
                     modConfig.userCfgWrite()
                 End If
                 Return 0
+            Case "newdetail"
+                StartBehindLicence(False)
+                rowInsert("Customer", "cusShort", "'cusF'")
+                rowInsert("Contract", "cctShort, cctCustomerID", "'cctF', '000000000001'")
+                rowInsert("Employee", "empShort, empIsSupervisor", "'doerF', true")
+                LogInAs("TestUser")
+                Dim frm As New frmTaskDetail
+                CType(frm, Form).Show()
+                Console.WriteLine(String.Format("doer={0}/{1} supv={2}/{3} cus={4}/{5} cct={6}", frm.cmb_Employee.Text, frm.cmb_Employee.Enabled, _
+                    frm.cmb_Supervisor.Text, frm.cmb_Supervisor.Enabled, frm.cmb_Customer.Text, frm.cmb_Customer.Enabled, frm.cmb_Contract.Text))
+                Return 0
+            Case "osuser"
+                StartBehindLicence(False)
+                For i As Integer = 1 To CInt(args(1))
+                    rowInsert("Employee", "empShort, empNTuser", "'os" & i & "', '" & Environment.UserName & "'")
+                Next
+                Dim lst As New TaskListBehindLicence
+                Console.WriteLine("logged in: " & getConfigStr("actualEmployeeShort"))
+                Return 0
             Case "main"
                 Return modMain.Main(args)
             Case "behind"
@@ -120,7 +139,9 @@ Public Module Harness
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
         Using p As Process = Process.Start(psi)
-            output = p.StandardOutput.ReadToEnd()
+            Dim reading As Threading.Tasks.Task(Of String) = p.StandardOutput.ReadToEndAsync()
+            If Not p.WaitForExit(60000) Then p.Kill()
+            output = reading.Result
             p.WaitForExit()
             Return p.ExitCode
         End Using
@@ -131,6 +152,15 @@ Public Module Harness
         Directory.CreateDirectory(dir)
         Return dir
     End Function
+
+    ''' <summary>Sets the logged-in employee as frmLogin does.</summary>
+    Public Sub LogInAs(ByVal name As String)
+        Dim emp As DataRow = selectRows("Employee", "empShort='" & name & "'").Rows(0)
+        setConfigValue("actualEmployeeID", "", CStr(emp("empEmployeeID")))
+        setConfigValue("actualEmployeeShort", "", name)
+        setConfigValue("actualEmployeeIsAdmin", "", CStr(emp("empIsAdmin")))
+        setConfigValue("actualEmployeeIsSupervisor", "", CStr(emp("empIsSupervisor")))
+    End Sub
 
     ''' <summary>Logs name in at the next login dialog and opens the ticket list.</summary>
     Public Function OpenTaskList(Optional ByVal name As String = "TestUser", Optional ByVal pw As String = "") As TaskListBehindLicence

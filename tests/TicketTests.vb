@@ -4,11 +4,7 @@ Public Class TicketTests
 
     Public Sub New()
         StartBehindLicence()
-        Dim emp As DataRow = selectRows("Employee", "empShort='TestUser'").Rows(0)
-        setConfigValue("actualEmployeeID", "", CStr(emp("empEmployeeID")))
-        setConfigValue("actualEmployeeShort", "", "TestUser")
-        setConfigValue("actualEmployeeIsAdmin", "", "True")
-        setConfigValue("actualEmployeeIsSupervisor", "", "True")
+        LogInAs("TestUser")
     End Sub
 
     Private Shared Function NewTicket(ByVal title As String, Optional ByVal cus As String = Nothing) As String
@@ -210,6 +206,37 @@ Public Class TicketTests
         Using w As New frmWorkUnit(tsk, wun, True)
             Assert.True(w.txt_WorkTime.ReadOnly And w.rtfBox.ReadOnly)
         End Using
+    End Sub
+
+    Private Shared Function RunWithSettings(ByVal name As String, ByVal settings As String, ByRef output As String, ByVal ParamArray args() As String) As Integer
+        Dim dir As String = NewDir(name)
+        Dim cfg As String = File.ReadAllText(Path.Combine(BinDir, "Config.Xml"))
+        ' the first entry of a key wins, so a key given here replaces the shipped one
+        For Each m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(settings, "name=""(\w+)""")
+            cfg = System.Text.RegularExpressions.Regex.Replace(cfg, "<ConfigValue name=""" & m.Groups(1).Value & """>[^<]*</ConfigValue>", "")
+        Next
+        File.WriteAllText(Path.Combine(dir, "Config.Xml"), cfg.Replace("</calratorConfig>", settings & "</calratorConfig>"))
+        Return RunChild(dir, output, args)
+    End Function
+
+    <Fact>
+    Public Sub ForcedSettingsFillAndLockTheCombos()
+        Dim output As String = Nothing
+        Assert.Equal(0, RunWithSettings("force", "<ConfigValue name=""forceDoer"">2</ConfigValue><ConfigValue name=""forceSupervisor"">2</ConfigValue><ConfigValue name=""forceCustomer"">1</ConfigValue>", output, "newdetail"))
+        Assert.Contains("doer=doerF/False supv=doerF/False cus=cusF/False cct=", output)
+        Assert.Equal(0, RunWithSettings("default", "<ConfigValue name=""defaultDoer"">2</ConfigValue><ConfigValue name=""defaultContract"">1</ConfigValue>", output, "newdetail"))
+        Assert.Contains("doer=doerF/True supv=/True cus=cusF/True cct=cctF", output)
+    End Sub
+
+    <Fact>
+    Public Sub OsUserLoginFindsExactlyOneEmployee()
+        Dim output As String = Nothing
+        Assert.Equal(0, RunWithSettings("osuser", "<ConfigValue name=""identifyEmployee"">osuser</ConfigValue>", output, "osuser", "1"))
+        Assert.Contains("logged in: os1", output)
+        Assert.Equal(1, RunWithSettings("osuser2", "<ConfigValue name=""identifyEmployee"">osuser</ConfigValue>", output, "osuser", "2"))
+        Assert.Contains("BOX: No single employee was found for the account " & Environment.UserName & ". Please contact your administrator.", output)
+        Assert.Equal(1, RunWithSettings("osdomain", "<ConfigValue name=""identifyEmployee"">osuser+domain</ConfigValue>", output, "osuser", "1"))
+        Assert.Contains("account " & Environment.UserName & "/" & Environment.UserDomainName & ".", output)
     End Sub
 
 End Class
