@@ -239,4 +239,31 @@ Public Class TicketTests
         Assert.Contains("account " & Environment.UserName & "/" & Environment.UserDomainName & ".", output)
     End Sub
 
+    <Fact>
+    Public Sub ListOpensNewAndExistingTickets()
+        Using lst As TaskListBehindLicence = OpenTaskList()
+            lst.choiceSelect.SelectedIndex = 2
+            AnswerNext(Of frmTaskDetail)(Sub(d)
+                                             d.txt_Short.Text = "from the list"
+                                             d.btnOk.PerformClick()
+                                         End Sub)
+            lst.btnNew.PerformClick()
+            Dim dt As DataTable = CType(lst.grdTaskList.DataSource, DataTable)
+            Dim found As DataRow() = dt.Select("tskShort='from the list'")
+            Assert.Equal(1, found.Length)
+            Dim id As String = CStr(found(0)("tskTaskID"))
+            Dim menu As frmContextMenu = CType(lst.grdTaskList.ContextMenu, frmContextMenu)
+            menu.rowNumber = Array.IndexOf(dt.Rows.Cast(Of DataRow).ToArray, found(0))
+            Dim opened As String = Nothing
+            AnswerNext(Of frmTaskDetail)(Sub(d)
+                                             opened = d.txt_Task.Text
+                                             d.txt_Short.Text = "changed in detail"
+                                             d.btnOk.PerformClick()
+                                         End Sub)
+            menu.detItem.PerformClick()
+            Assert.Equal(id, opened)
+            Assert.Equal(1, CType(lst.grdTaskList.DataSource, DataTable).Select("tskShort='changed in detail'").Length)
+        End Using
+    End Sub
+
 End Class

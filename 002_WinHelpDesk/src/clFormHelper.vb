@@ -163,6 +163,8 @@ Friend Class clFormHelper
         While lator.MoveNext()
             gcol.Remove(remList.Item(lator.Key))
         End While
+        ' Lays the grid out again for the remaining columns (Mono's grid keeps the old count).
+        myGrid.PerformLayout()
 
     End Sub
 
