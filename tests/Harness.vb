@@ -189,3 +189,28 @@ Public Class TaskListBehindLicence
         Me.Text = appNameShow & ": " & resGetString("#licTempLicenceDays", licDaysToRun)
     End Sub
 End Class
+
+''' <summary>The customers behind their licence check: OnLoad does what frmCustomer_Load does after it.</summary>
+Public Class CustomerBehindLicence
+    Inherits frmCustomer
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        Me.Icon = appIcon
+        Dim dt As DataTable = selectRows("Customer", "", "", "cusShort", "")
+        dt.Columns("cusShort").AllowDBNull = False
+        grdCustomer.SetDataBinding(dt, "")
+        GetType(frmCustomer).GetField("frmHelper", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Me, New clFormHelper(Me.Name, grdCustomer, "Customer", "cusShort"))
+    End Sub
+End Class
+
+''' <summary>The employees behind their licence check: OnLoad does what frmEmployee_Load does after it.</summary>
+Public Class EmployeeBehindLicence
+    Inherits frmEmployee
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        Me.Icon = appIcon
+        Dim dt As DataTable = selectRows("Employee", , , "empShort")
+        dt.Columns("empShort").AllowDBNull = False
+        grdEmployee.SetDataBinding(dt, "")
+        GetType(frmEmployee).GetField("frmHelper", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Me, New clFormHelper(Me.Name, grdEmployee, "Employee", "empShort"))
+        initTest()
+    End Sub
+End Class

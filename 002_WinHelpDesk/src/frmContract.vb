@@ -78,6 +78,7 @@ Partial Public Class frmContract
         ' remove the customer column from the table style of this datagrid.
         Dim cust As DataGridColumnStyle = grdContract.TableStyles("Contract").GridColumnStyles("cctCustomerID")
         grdContract.TableStyles("Contract").GridColumnStyles.Remove(cust)
+        grdContract.PerformLayout()
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOk.Click

@@ -1,0 +1,185 @@
+Imports System.IO
+
+Public Class MasterDataTests
+
+    Public Sub New()
+        StartBehindLicence()
+        LogInAs("TestUser")
+    End Sub
+
+    Private Shared Function RowIndex(ByVal grid As DataGrid, ByVal column As String, ByVal value As String) As Integer
+        Dim view As DataView = CType(grid.DataSource, DataTable).DefaultView
+        For i As Integer = 0 To view.Count - 1
+            If view(i)(column).ToString = value Then Return i
+        Next
+        Return -1
+    End Function
+
+    <Fact>
+    Public Sub CustomersAreAddedChangedAndDeleted()
+        rowInsert("Customer", "cusShort", "'mdGone'")
+        Using frm As New CustomerBehindLicence
+            CType(frm, Form).Show()
+            Dim dt As DataTable = CType(frm.grdCustomer.DataSource, DataTable)
+            Dim r As DataRow = dt.NewRow
+            r("cusShort") = "mdNew"
+            dt.Rows.Add(r)
+            frm.btnStore.PerformClick()
+            Dim i As Integer = RowIndex(frm.grdCustomer, "cusShort", "mdNew")
+            CType(frm.grdCustomer.DataSource, DataTable).DefaultView(i).Row("cusName") = "new name"
+            frm.grdCustomer.CurrentRowIndex = RowIndex(frm.grdCustomer, "cusShort", "mdGone")
+            CType(frm.grdCustomer.ContextMenu, frmContextMenu).delItem.PerformClick()
+            frm.btnOk.PerformClick()
+        End Using
+        Assert.Equal("new name", selectRows("Customer", "cusShort='mdNew'").Rows(0)("cusName"))
+        Assert.Equal(0, selectRows("Customer", "cusShort='mdGone'").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub CustomerShortNameIsUniqueAndNotEmpty()
+        Dim boxes As List(Of String) = CollectBoxes()
+        rowInsert("Customer", "cusShort", "'mdTaken'")
+        rowInsert("Customer", "cusShort", "'mdOther'")
+        Using frm As New CustomerBehindLicence
+            CType(frm, Form).Show()
+            Dim row As DataRowView = CType(frm.grdCustomer.DataSource, DataTable).DefaultView(RowIndex(frm.grdCustomer, "cusShort", "mdOther"))
+            Assert.ThrowsAny(Of Exception)(Sub() row("cusShort") = " MDTAKEN ")
+            Assert.Equal("This value is not allowed here.", boxes.Single)
+            Assert.ThrowsAny(Of NoNullAllowedException)(Sub() row("cusShort") = DBNull.Value)
+            Assert.Equal("mdOther", row("cusShort"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StaleCustomerIsRefusedWithTheRevisionMessage()
+        Dim boxes As List(Of String) = CollectBoxes()
+        Dim id As String = rowInsert("Customer", "cusShort", "'mdStale'")
+        Using frm As New CustomerBehindLicence
+            CType(frm, Form).Show()
+            rowUpdate("Customer", id, 1, "cusName='elsewhere'")
+            CType(frm.grdCustomer.DataSource, DataTable).DefaultView(RowIndex(frm.grdCustomer, "cusShort", "mdStale")).Row("cusName") = "here"
+            Try
+                frm.btnStore.PerformClick()
+            Catch ex As AppExceptionRowChangedInMeantime
+            End Try
+        End Using
+        Assert.StartsWith("The data were changed by someone else", boxes.First)
+        Assert.Equal("elsewhere", selectRows("Customer", "cusCustomerID='" & id & "'").Rows(0)("cusName"))
+    End Sub
+
+    <Fact>
+    Public Sub ContractsBelongToTheirCustomer()
+        Dim cus As String = rowInsert("Customer", "cusShort, cusName", "'mdCon', 'with contracts'")
+        Using frm As New CustomerBehindLicence
+            CType(frm, Form).Show()
+            frm.grdCustomer.CurrentRowIndex = RowIndex(frm.grdCustomer, "cusShort", "mdCon")
+            Dim label As String = Nothing
+            AnswerNext(Of frmContract)(Sub(c)
+                                           label = c.lblCustomer.Text
+                                           Dim dt As DataTable = CType(c.grdContract.DataSource, DataTable)
+                                           Dim r As DataRow = dt.NewRow
+                                           r("cctShort") = "mdContract"
+                                           dt.Rows.Add(r)
+                                           c.btnOk.PerformClick()
+                                       End Sub)
+            CType(frm.grdCustomer.ContextMenu, frmContextMenu).conItem.PerformClick()
+            Assert.Equal("with contracts : mdCon", label)
+        End Using
+        Assert.Equal(cus, selectRows("Contract", "cctShort='mdContract'").Rows(0)("cctCustomerID"))
+    End Sub
+
+    <Fact>
+    Public Sub EmployeePasswordIsMaskedStoredEncodedAndLogsIn()
+        Using frm As New EmployeeBehindLicence
+            CType(frm, Form).Show()
+            Dim style As DataGridTableStyle = frm.grdEmployee.TableStyles("Employee")
+            Assert.IsType(Of clPwTextBoxColumn)(style.GridColumnStyles("empPw"))
+            Dim dt As DataTable = CType(frm.grdEmployee.DataSource, DataTable)
+            Dim r As DataRow = dt.NewRow
+            r("empShort") = "mdEmp"
+            r("empPw") = "s3cret"
+            dt.Rows.Add(r)
+            frm.btnOk.PerformClick()
+        End Using
+        Assert.Equal(encodePw1("s3cret"), selectRows("Employee", "empShort='mdEmp'").Rows(0)("empPw"))
+        Using login As New frmLogin
+            CType(login, Form).Show()
+            login.txtName.Text = "mdEmp"
+            login.txtPassword.Text = "s3cret"
+            login.btnOk.PerformClick()
+            Assert.Equal(DialogResult.OK, login.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClientsAreStoredAndTheClientCanBeChanged()
+        Using frm As New frmClient
+            CType(frm, Form).Show()
+            Dim dt As DataTable = CType(frm.grdClient.DataSource, DataTable)
+            Dim r As DataRow = dt.NewRow
+            r("cltShort") = "mdClient"
+            dt.Rows.Add(r)
+            frm.btnStore.PerformClick()
+        End Using
+        Dim clt As String = CStr(selectRows("Client", "cltShort='mdClient'").Rows(0)("cltClientID"))
+        Assert.Matches("^[0-9]{2}$", clt)
+        Using lst As TaskListBehindLicence = OpenTaskList()
+            AnswerNext(Of frmChangeClient)(Sub(c)
+                                               For Each item As clComboItem In c.cmbChangeClient.Items
+                                                   If item.getIndex = clt Then c.cmbChangeClient.SelectedItem = item
+                                               Next
+                                               c.btn_Ok.PerformClick()
+                                           End Sub)
+            lst.mnuChangeClient.PerformClick()
+            Assert.Equal(clt, getConfigStr("actualClient"))
+            setConfigValue("actualClient", "", "00")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LicenceDialogShowsTheStoredKeyAndRefusesEmptyOrWrongOnes()
+        Dim boxes As List(Of String) = CollectBoxes()
+        Dim mgr As New calratorLicMgr(appNameLic, appVersion)
+        mgr.storeAppKey("1234-abcd", "stored name")
+        Try
+            Using frm As New frmLicence
+                CType(frm, Form).Show()
+                Assert.Equal("stored name", frm.txtInstallName.Text)
+                Assert.Equal("1234-abcd", frm.txtLicenceKey.Text)
+                frm.txtLicenceKey.Text = ""
+                frm.btnOk.PerformClick()
+                frm.txtLicenceKey.Text = "23456-789ab-cdefg-hijkm-nopqr"
+                frm.btnOk.PerformClick()
+                Assert.Equal(DialogResult.None, frm.DialogResult)
+            End Using
+            Assert.Equal(New String() {"Please enter the installation name and the licence key.", "The licence key is not valid."}, boxes.ToArray)
+            Assert.Equal("1234-abcd", mgr.findAppKey()(1))
+        Finally
+            mgr.removeAppKey()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AboutHomepageAndSupport()
+        Dim log As String = Path.Combine(BinDir, "IExplore.log")
+        File.Delete(log)
+        Environment.SetEnvironmentVariable("IEXPLORE_LOG", log)
+        Using lst As TaskListBehindLicence = OpenTaskList()
+            Dim about As String = Nothing
+            AnswerNext(Of frmAbout)(Sub(a)
+                                        about = a.lblAbout.Text
+                                        a.Close()
+                                    End Sub)
+            lst.mnu_About.PerformClick()
+            Assert.Equal("WinHelpDesk v1.0", about)
+            lst.mnu_Homepage.PerformClick()
+            lst.mnu_Support.PerformClick()
+        End Using
+        For i As Integer = 1 To 50
+            If File.Exists(log) AndAlso File.ReadAllLines(log).Length = 2 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal(New String() {"http://www.vendor.example", "http://forum.vendor.example/viewforum.php?f=21"}, File.ReadAllLines(log))
+    End Sub
+
+End Class
