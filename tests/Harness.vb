@@ -12,6 +12,18 @@ Public Module Harness
     Public Function Main(ByVal args() As String) As Integer
         ' Each message box is answered, and its text printed, so no run waits for a person.
         AnswerAll(Of frmCustMsgBox)(Sub(f) Console.WriteLine("BOX: " & f.txtTextMain.Text))
+        ' and so is each of Mono's own message boxes (MsgBox)
+        Dim msgBoxes As New Timer With {.Interval = 100}
+        AddHandler msgBoxes.Tick, Sub()
+                                      For Each f As Form In Application.OpenForms
+                                          If f.GetType.Name = "MessageBoxForm" Then
+                                              Console.WriteLine("MSGBOX")
+                                              f.Close()
+                                              Exit For
+                                          End If
+                                      Next
+                                  End Sub
+        msgBoxes.Start()
         Select Case args(0)
             Case "licopt"
                 For Each opt As String In New String() {"False", "True"}
@@ -53,6 +65,12 @@ Public Module Harness
                 Next
                 Dim lst As New TaskListBehindLicence
                 Console.WriteLine("logged in: " & getConfigStr("actualEmployeeShort"))
+                Return 0
+            Case "db"
+                StartBehindLicence(False)
+                Console.WriteLine("customers " & selectRows("Customer").Rows.Count)
+                Console.WriteLine("tasks " & String.Join(",", selectRows("Task", "", "tskShort", "tskShort").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))))
+                rowInsert("Customer", "cusShort", "'c'")
                 Return 0
             Case "main"
                 Return modMain.Main(args)
@@ -127,15 +145,20 @@ Public Module Harness
     ''' returns its exit code; output gets what it printed.
     ''' </summary>
     Public Function RunChild(ByVal dir As String, ByRef output As String, ByVal ParamArray args() As String) As Integer
-        Directory.CreateDirectory(dir)
+        Return RunChildIn(dir, dir, output, args)
+    End Function
+
+    ''' <summary>As RunChild, with the working folder cwd.</summary>
+    Public Function RunChildIn(ByVal dir As String, ByVal cwd As String, ByRef output As String, ByVal ParamArray args() As String) As Integer
+        Directory.CreateDirectory(cwd)
         For Each f As String In Directory.GetFiles(BinDir)
             Dim name As String = Path.GetFileName(f)
             If Not (name.EndsWith(".mdb") OrElse name = Environment.UserName & ".xml" OrElse name.EndsWith(".to")) AndAlso Not File.Exists(Path.Combine(dir, name)) Then
                 File.Copy(f, Path.Combine(dir, name))
             End If
         Next
-        Dim psi As New ProcessStartInfo("mono", "Tests.exe " & String.Join(" ", args))
-        psi.WorkingDirectory = dir
+        Dim psi As New ProcessStartInfo("mono", Path.Combine(dir, "Tests.exe") & " " & String.Join(" ", args))
+        psi.WorkingDirectory = cwd
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
         Using p As Process = Process.Start(psi)

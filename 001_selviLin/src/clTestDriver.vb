@@ -260,8 +260,20 @@ Public Class clTestDriver
         End Try
         ' Reached after success and after an error, so the application shuts down whenever the
         ' script ends.
-        Application.Exit()
+        exitApplication()
 
+    End Sub
+
+    ''' <summary>
+    ''' Ends the application on the forms' own thread: called from the driver's thread,
+    ''' Application.Exit would end only that thread's message loop (so it is under Mono).
+    ''' </summary>
+    Private Shared Sub exitApplication()
+        If Application.OpenForms.Count > 0 Then
+            Application.OpenForms(0).Invoke(New myDel(AddressOf Application.Exit))
+        Else
+            Application.Exit()
+        End If
     End Sub
 
     '-----------------------------------------------------------------------------------
@@ -332,7 +344,7 @@ Public Class clTestDriver
             Case "Term"
                 ' The optional second part is logged as the reason for terminating.
                 tdLog("clTestDriver: Terminated by Command  " & CStr(IIf(myStrings.Length > 1, myStrings(1).Trim, "")))
-                Application.Exit()
+                exitApplication()
                 ' Application.Exit does not stop this thread. The pause gives the forms time
                 ' to close before the next line is read.
                 Threading.Thread.Sleep(5000)
