@@ -38,7 +38,7 @@ Public Class ConfigTests
 
     <Fact>
     Public Sub ItemsOfAKeyComeSortedAndLowercase()
-        Assert.Equal(New String() {"1mine", "2open", "3all", "4customer", "5contract", "6doer", "7supervisor"}, getConfigItems("TaskOverviewSelect"))
+        Assert.Equal(New String() {"1mine", "2open", "3all", "4customer", "5contract", "6doer", "7supervisor", "8client"}, getConfigItems("TaskOverviewSelect"))
         Assert.Empty(getConfigItems("mailInServer"))
         Assert.ThrowsAny(Of AppException)(Sub() getConfigItems("noSuchKey"))
     End Sub

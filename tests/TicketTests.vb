@@ -40,7 +40,7 @@ Public Class TicketTests
         Dim tsk As String = NewTicket("view ticket", cus)
         NewTicket("other ticket")
         Using lst As TaskListBehindLicence = OpenTaskList()
-            Assert.Equal(7, lst.choiceSelect.Items.Count)
+            Assert.Equal(8, lst.choiceSelect.Items.Count)
             Assert.Equal("My open tickets", lst.choiceSelect.Text)
             Assert.True(lst.mnuCustomers.Visible And lst.mnuEmployee.Visible)
             Assert.False(lst.mnuClients.Visible Or lst.mnuChangeClient.Visible)
@@ -63,6 +63,8 @@ Public Class TicketTests
             Assert.Equal("4customer", getConfigStr("lastTaskOverviewSelect"))
             Assert.True(checkConfigExists("screenPosX"))
             Assert.NotEmpty(getConfigItems("columnWidth"))
+            lst.choiceSelect.SelectedIndex = 7
+            Assert.Single(CType(lst.grdTaskList.DataSource, DataTable).Select("tskShort='other ticket'"))
         End Using
     End Sub
 
