@@ -159,6 +159,14 @@ Public Class MasterDataTests
         End Try
     End Sub
 
+    ''' <summary>The browser stand-in runs in a process of its own: wait until it has written.</summary>
+    Private Shared Sub WaitForLines(ByVal file As String, ByVal count As Integer)
+        For i As Integer = 1 To 100
+            If IO.File.Exists(file) AndAlso IO.File.ReadAllLines(file).Length >= count Then Return
+            Threading.Thread.Sleep(100)
+        Next
+    End Sub
+
     <Fact>
     Public Sub AboutHomepageAndSupport()
         Dim log As String = Path.Combine(BinDir, "IExplore.log")
@@ -173,12 +181,10 @@ Public Class MasterDataTests
             lst.mnu_About.PerformClick()
             Assert.Equal("WinHelpDesk v1.0", about)
             lst.mnu_Homepage.PerformClick()
+            WaitForLines(log, 1)
             lst.mnu_Support.PerformClick()
+            WaitForLines(log, 2)
         End Using
-        For i As Integer = 1 To 50
-            If File.Exists(log) AndAlso File.ReadAllLines(log).Length = 2 Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
         Assert.Equal(New String() {"http://www.vendor.example", "http://forum.vendor.example/viewforum.php?f=21"}, File.ReadAllLines(log))
     End Sub
 
