@@ -82,11 +82,8 @@ Public Class ConfigTests
 
     <Fact>
     Public Sub MoreThanOneForcedOrDefaultCustomerOrContractAborts()
-        Dim dir As String = NewDir("force")
-        Dim cfg As String = File.ReadAllText(Path.Combine(BinDir, "Config.Xml"))
-        File.WriteAllText(Path.Combine(dir, "Config.Xml"), cfg.Replace("</calratorConfig>", "<ConfigValue name=""forceCustomer"">1</ConfigValue><ConfigValue name=""defaultContract"">2</ConfigValue></calratorConfig>"))
         Dim output As String = Nothing
-        Assert.Equal(1, RunChild(dir, output, "behind"))
+        Assert.Equal(1, RunWithSettings("force", "<ConfigValue name=""forceCustomer"">1</ConfigValue><ConfigValue name=""defaultContract"">2</ConfigValue>", output, "behind"))
         Assert.Contains("BOX: Only one of forceCustomer, forceContract, defaultCustomer and defaultContract may be set: 000000000001///000000000002", output)
     End Sub
 

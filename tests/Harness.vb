@@ -170,6 +170,18 @@ Public Module Harness
         End Using
     End Function
 
+    ''' <summary>As RunChild, in a new folder whose Config.Xml also holds settings.</summary>
+    Public Function RunWithSettings(ByVal name As String, ByVal settings As String, ByRef output As String, ByVal ParamArray args() As String) As Integer
+        Dim dir As String = NewDir(name)
+        Dim cfg As String = File.ReadAllText(Path.Combine(BinDir, "Config.Xml"))
+        ' the first entry of a key wins, so a key given here replaces the shipped one
+        For Each m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(settings, "name=""(\w+)""")
+            cfg = System.Text.RegularExpressions.Regex.Replace(cfg, "<ConfigValue name=""" & m.Groups(1).Value & """>[^<]*</ConfigValue>", "")
+        Next
+        File.WriteAllText(Path.Combine(dir, "Config.Xml"), cfg.Replace("</calratorConfig>", settings & "</calratorConfig>"))
+        Return RunChild(dir, output, args)
+    End Function
+
     Public Function NewDir(ByVal name As String) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "whd-" & name & "-" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(dir)

@@ -213,17 +213,6 @@ Public Class TicketTests
         End Using
     End Sub
 
-    Private Shared Function RunWithSettings(ByVal name As String, ByVal settings As String, ByRef output As String, ByVal ParamArray args() As String) As Integer
-        Dim dir As String = NewDir(name)
-        Dim cfg As String = File.ReadAllText(Path.Combine(BinDir, "Config.Xml"))
-        ' the first entry of a key wins, so a key given here replaces the shipped one
-        For Each m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(settings, "name=""(\w+)""")
-            cfg = System.Text.RegularExpressions.Regex.Replace(cfg, "<ConfigValue name=""" & m.Groups(1).Value & """>[^<]*</ConfigValue>", "")
-        Next
-        File.WriteAllText(Path.Combine(dir, "Config.Xml"), cfg.Replace("</calratorConfig>", settings & "</calratorConfig>"))
-        Return RunChild(dir, output, args)
-    End Function
-
     <Fact>
     Public Sub ForcedSettingsFillAndLockTheCombos()
         Dim output As String = Nothing
