@@ -42,6 +42,7 @@ Public Class MasterDataTests
         rowInsert("Customer", "cusShort", "'mdOther'")
         Using frm As New CustomerBehindLicence
             CType(frm, Form).Show()
+            frm.btnStore.PerformClick()
             Dim row As DataRowView = CType(frm.grdCustomer.DataSource, DataTable).DefaultView(RowIndex(frm.grdCustomer, "cusShort", "mdOther"))
             Assert.ThrowsAny(Of Exception)(Sub() row("cusShort") = " MDTAKEN ")
             Assert.Equal("This value is not allowed here.", boxes.Single)
@@ -58,13 +59,14 @@ Public Class MasterDataTests
             CType(frm, Form).Show()
             rowUpdate("Customer", id, 1, "cusName='elsewhere'")
             CType(frm.grdCustomer.DataSource, DataTable).DefaultView(RowIndex(frm.grdCustomer, "cusShort", "mdStale")).Row("cusName") = "here"
-            Try
-                frm.btnStore.PerformClick()
-            Catch ex As AppExceptionRowChangedInMeantime
-            End Try
+            frm.btnStore.PerformClick()
+            Assert.StartsWith("The data were changed by someone else", boxes.Single)
+            Dim row As DataRow = CType(frm.grdCustomer.DataSource, DataTable).DefaultView(RowIndex(frm.grdCustomer, "cusShort", "mdStale")).Row
+            Assert.Equal("elsewhere", row("cusName"))
+            row("cusName") = "here"
+            frm.btnStore.PerformClick()
         End Using
-        Assert.StartsWith("The data were changed by someone else", boxes.First)
-        Assert.Equal("elsewhere", selectRows("Customer", "cusCustomerID='" & id & "'").Rows(0)("cusName"))
+        Assert.Equal("here", selectRows("Customer", "cusCustomerID='" & id & "'").Rows(0)("cusName"))
     End Sub
 
     <Fact>
@@ -80,12 +82,18 @@ Public Class MasterDataTests
                                            Dim r As DataRow = dt.NewRow
                                            r("cctShort") = "mdContract"
                                            dt.Rows.Add(r)
+                                           c.btnStore.PerformClick()
+                                           dt = CType(c.grdContract.DataSource, DataTable)
+                                           r = dt.NewRow
+                                           r("cctShort") = "mdAfterApply"
+                                           dt.Rows.Add(r)
                                            c.btnOk.PerformClick()
                                        End Sub)
             CType(frm.grdCustomer.ContextMenu, frmContextMenu).conItem.PerformClick()
             Assert.Equal("with contracts : mdCon", label)
         End Using
         Assert.Equal(cus, selectRows("Contract", "cctShort='mdContract'").Rows(0)("cctCustomerID"))
+        Assert.Equal(cus, selectRows("Contract", "cctShort='mdAfterApply'").Rows(0)("cctCustomerID"))
     End Sub
 
     <Fact>
@@ -94,6 +102,7 @@ Public Class MasterDataTests
             CType(frm, Form).Show()
             Dim style As DataGridTableStyle = frm.grdEmployee.TableStyles("Employee")
             Assert.IsType(Of clPwTextBoxColumn)(style.GridColumnStyles("empPw"))
+            style.GridColumnStyles("empPw").Width = 123
             Dim dt As DataTable = CType(frm.grdEmployee.DataSource, DataTable)
             Dim r As DataRow = dt.NewRow
             r("empShort") = "mdEmp"
@@ -102,6 +111,10 @@ Public Class MasterDataTests
             frm.btnOk.PerformClick()
         End Using
         Assert.Equal(encodePw1("s3cret"), selectRows("Employee", "empShort='mdEmp'").Rows(0)("empPw"))
+        Using frm As New EmployeeBehindLicence
+            CType(frm, Form).Show()
+            Assert.Equal(123, frm.grdEmployee.TableStyles("Employee").GridColumnStyles("empPw").Width)
+        End Using
         Using login As New frmLogin
             CType(login, Form).Show()
             login.txtName.Text = "mdEmp"
@@ -133,6 +146,15 @@ Public Class MasterDataTests
             lst.mnuChangeClient.PerformClick()
             Assert.Equal(clt, getConfigStr("actualClient"))
             setConfigValue("actualClient", "", "00")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OkClosesTheDialogAndTheWindowBehindWorks()
+        Using lst As TaskListBehindLicence = OpenTaskList()
+            AnswerNext(Of frmClient)(Sub(c) c.btnOk.PerformClick())
+            lst.mnuClients.PerformClick()
+            Assert.True(lst.Enabled)
         End Using
     End Sub
 

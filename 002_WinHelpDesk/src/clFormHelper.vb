@@ -61,8 +61,8 @@ Friend Class clFormHelper
         myGrid = _dataGrid
         tableName = _tableName
         initGrid(_unique)
-        ' The grid must already be bound to a DataTable, or the cast fails. The handler stays on
-        ' this table object, and a table bound later by storeMyChanges does not get it.
+        ' The grid must already be bound to a DataTable, or the cast fails. storeMyChanges hands
+        ' the handler on to each table it binds later.
         AddHandler CType(myGrid.DataSource, DataTable).ColumnChanging, AddressOf ColumnChanging
     End Sub
 
@@ -145,10 +145,10 @@ Friend Class clFormHelper
             textColumn.MappingName = "empPw"
             textColumn.HeaderText = "empPw"
             textColumn.HeaderText = resGetString("#col_" + textColumn.MappingName)
-            ' Unlike the other columns, this width key uses the resource header text. The width is
-            ' 75 when no value is configured.
-            If getConfigInt("columnWidth", frmName + textColumn.HeaderText) <> Nothing Then
-                textColumn.Width = getConfigInt("columnWidth", frmName + textColumn.HeaderText)
+            ' The width is read under the key setValues stores it under, and is 75 when no value
+            ' is configured.
+            If getConfigInt("columnWidth", frmName + textColumn.MappingName) <> Nothing Then
+                textColumn.Width = getConfigInt("columnWidth", frmName + textColumn.MappingName)
             Else
                 textColumn.Width = 75
             End If
@@ -293,7 +293,7 @@ Friend Class clFormHelper
             ' This is set after every reload so that the rebound table rejects an empty cusShort.
             If tableName.Equals("Customer") Then : dataTbl.Columns("cusShort").AllowDBNull = False
             End If
-            myGrid.SetDataBinding(dataTbl, "")
+            bindReloaded(dataTbl)
             myGrid.CurrentRowIndex = _index
 
             Return True
@@ -302,25 +302,37 @@ Friend Class clFormHelper
             MsgBox2Level(resGetString("#errorDbRevision"), exTSRowAct.ToString)
             Dim dataTbl As DataTable = CType(myGrid.DataSource, DataTable)
 
-            storeAllChanges(tableName, CType(myGrid.DataSource, DataTable))
             dataTbl = selectRows(tableName, _where, , _sort)
             If tableName.Equals("Customer") Then : dataTbl.Columns("cusShort").AllowDBNull = False
             End If
-            myGrid.SetDataBinding(dataTbl, "")
+            bindReloaded(dataTbl)
             Return False
         Catch exOleDb As OleDb.OleDbException
             MsgBox2Level(resGetString("#errorDbUpdate"), exOleDb.ToString)
             Dim dataTbl As DataTable = CType(myGrid.DataSource, DataTable)
 
-            storeAllChanges(tableName, CType(myGrid.DataSource, DataTable))
             dataTbl = selectRows(tableName, _where, , _sort)
             If tableName.Equals("Customer") Then : dataTbl.Columns("cusShort").AllowDBNull = False
             End If
-            myGrid.SetDataBinding(dataTbl, "")
+            bindReloaded(dataTbl)
             Return False
         End Try
 
     End Function
+
+    '*************************************************************************
+    ' Purpose   : binds a reloaded table with the defaults, not-null columns
+    '             and unique check of the table it replaces
+    '*************************************************************************
+
+    Private Sub bindReloaded(ByVal _reloaded As DataTable)
+        For Each col As DataColumn In CType(myGrid.DataSource, DataTable).Columns
+            _reloaded.Columns(col.ColumnName).DefaultValue = col.DefaultValue
+            _reloaded.Columns(col.ColumnName).AllowDBNull = col.AllowDBNull
+        Next
+        If uniqueCol IsNot Nothing Then AddHandler _reloaded.ColumnChanging, AddressOf ColumnChanging
+        myGrid.SetDataBinding(_reloaded, "")
+    End Sub
 
     '*************************************************************************
     ' Purpose   : Checks if a delete is possible. 

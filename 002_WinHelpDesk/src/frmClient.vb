@@ -51,8 +51,7 @@ Public Class frmClient
         ' Only a successful store closes the dialog; after a failure the dialog stays open so the
         ' user can correct the rows.
         If frmHelper.storeMyChanges(0, "", "") Then
-            btnOk.DialogResult = DialogResult.OK
-            Me.Dispose()
+            Me.DialogResult = DialogResult.OK
         Else
             ' show error
             grdClient.Refresh()

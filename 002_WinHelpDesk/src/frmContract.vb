@@ -89,8 +89,7 @@ Partial Public Class frmContract
         formHelper.setValues()
         result = formHelper.storeMyChanges(0, "", "")
         If result Then
-            btnOk.DialogResult = Windows.Forms.DialogResult.OK
-            Me.Dispose()
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         Else
             ' If the plain store fails, it is retried with the current row, the customer filter
             ' and the sort column; the grid is refreshed only when that also fails.

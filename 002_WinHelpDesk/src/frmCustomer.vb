@@ -150,8 +150,7 @@ Public Class frmCustomer
 
         frmHelper.setValues()
         If frmHelper.storeMyChanges() Then
-            Me.btnOk.DialogResult = System.Windows.Forms.DialogResult.OK
-            Me.Dispose()
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Else
             grdCustomer.Refresh()
         End If

@@ -79,8 +79,7 @@ Public Class frmEmployee
 		' On failure the form stays open and the grid is redrawn, so the user can correct the rows
 		' and try again.
 		If frmHelper.storeMyChanges Then
-			btnOk.DialogResult = DialogResult.OK
-			Me.Dispose()
+			Me.DialogResult = DialogResult.OK
 		Else
 			grdEmployee.Refresh()
 		End If
