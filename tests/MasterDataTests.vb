@@ -145,6 +145,10 @@ Public Class MasterDataTests
                                            End Sub)
             lst.mnuChangeClient.PerformClick()
             Assert.Equal(clt, getConfigStr("actualClient"))
+            Dim tsk As String = rowInsert("Task", "tskTaskIDMain, tskShort, tskEmployeeIDDoer", "'$id$', 'of this client', '" & getConfigStr("actualEmployeeID") & "'")
+            rowInsert("MainTaskInfo", "mtiTaskID", "'" & tsk & "'")
+            lst.choiceSelect.SelectedIndex = 7
+            Assert.Equal(tsk, CType(lst.grdTaskList.DataSource, DataTable).Rows.Cast(Of DataRow).Single()("tskTaskID"))
             setConfigValue("actualClient", "", "00")
         End Using
     End Sub
@@ -200,8 +204,10 @@ Public Class MasterDataTests
                                         about = a.lblAbout.Text
                                         a.Close()
                                     End Sub)
+            betaVersion = True
             lst.mnu_About.PerformClick()
-            Assert.Equal("WinHelpDesk v1.0", about)
+            betaVersion = False
+            Assert.Equal("WinHelpDesk 1.0.0.0" & vbLf & "Beta version, usable until " & betaLimit.ToShortDateString, about)
             lst.mnu_Homepage.PerformClick()
             WaitForLines(log, 1)
             lst.mnu_Support.PerformClick()

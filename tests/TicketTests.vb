@@ -108,6 +108,18 @@ Public Class TicketTests
 
 
     <Fact>
+    Public Sub PriorityTakesDigitsOnly()
+        Using frm As New frmTaskDetail
+            Dim onKeyPress As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            For Each key As Char In "a7"
+                Dim e As New KeyPressEventArgs(key)
+                onKeyPress.Invoke(frm.txt_Priority, New Object() {e})
+                Assert.Equal(key = "a"c, e.Handled)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StatusFollowsTheAssignedDoer()
         Using frm As New frmTaskDetail
             CType(frm, Form).Show()
@@ -131,12 +143,18 @@ Public Class TicketTests
         Dim tsk As String = NewTicket("stale")
         Using frm As New frmTaskDetail(tsk)
             CType(frm, Form).Show()
+            Dim employees As Integer = frm.cmb_Employee.Items.Count
             rowUpdate("Task", tsk, 1, "tskShort='changed elsewhere'")
             frm.txt_Short.Text = "mine"
             frm.btnOk.PerformClick()
+            Assert.Equal("The ticket was changed by someone else in the meantime and is loaded again.", boxes.Single)
+            Assert.Equal("changed elsewhere", frm.txt_Short.Text)
+            Assert.Equal(employees, frm.cmb_Employee.Items.Count)
+            frm.txt_Short.Text = "mine"
+            frm.btnOk.PerformClick()
         End Using
-        Assert.Equal("The ticket was changed by someone else in the meantime and is loaded again.", boxes.First)
-        Assert.Equal("changed elsewhere", selectRows("Task", "tskTaskID='" & tsk & "'").Rows(0)("tskShort"))
+        Assert.Single(boxes)
+        Assert.Equal("mine", selectRows("Task", "tskTaskID='" & tsk & "'").Rows(0)("tskShort"))
     End Sub
 
     <Fact>

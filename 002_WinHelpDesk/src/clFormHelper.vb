@@ -663,6 +663,11 @@ Friend Class clFormHelper
         Dim definedCustomer As DataTable
         Dim customerNrStr As String
 
+        ' The client, customer, employee and supervisor lists are cleared first, so a reload lists
+        ' each entry once.
+        frm.cmb_Client.Items.Clear() : frm.cmb_Customer.Items.Clear()
+        frm.cmb_Employee.Items.Clear() : frm.cmb_Supervisor.Items.Clear()
+
         ' Forced and default values are applied only to a new main task; existing tasks and
         ' subtasks keep the numbers already in rowValues. getForceNr also fills and disables
         ' combos, so these calls come before the lists below are filled.
@@ -686,8 +691,6 @@ Friend Class clFormHelper
 
         frm.cmb_Client.BeginUpdate()
 
-        ' Items are appended without clearing, so fillCombos expects empty client, customer,
-        ' employee and supervisor lists.
         For Each row In ds.Rows
             frm.cmb_Client.Items.Add(New ComboHelper(row.Item("cltShort"), _
                                             row.Item("cltClientID")))

@@ -683,7 +683,7 @@ Public Class frmTaskDetail
         Me.OnHelpRequested(New System.Windows.Forms.HelpEventArgs(New Point(0, 0)))
     End Sub
 
-    Private Sub txt_Priority_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txt_Priority_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt_Priority.KeyPress
         If Not Char.IsDigit(e.KeyChar) And Not Char.IsControl(e.KeyChar) Then
             e.Handled = True
         Else
@@ -916,18 +916,16 @@ Public Class frmTaskDetail
                 modDB.rowDelete("Task", rowValues.getTaskNr(), rowValues.getRevNr())
             End If
 
-            Dim newConRow As DataRow
-            newConRow = frmHelper.getConRow(Me)
+            exsistingInit(frmHelper.getConRow(Me))
 
-            ' Rebuilds the form from rowValues. Both RTF boxes are cleared and, for an existing
-            ' task, refilled from the stored texts, so edits in them are lost.
+            ' Rebuilds the form from the reloaded row. Both RTF boxes are cleared and, for an
+            ' existing task, refilled from the stored texts, so edits in them are lost.
             Call myInit()
 
         Catch ex As AppExceptionRowChangedInMeantime
             rowException = CType(ex, AppExceptionRowChangedInMeantime)
 
-            Dim newConRow As DataRow
-            newConRow = frmHelper.getConRow(Me)
+            exsistingInit(frmHelper.getConRow(Me))
 
             Call myInit()
 

@@ -92,7 +92,7 @@ Public Class frmTaskList
                 Dim ShowSelText As String = valuesSplitted(0)
                 ' A label starting with "#" is a resource key and is replaced by its text.
                 If ShowSelText.Substring(0, 1) = "#" Then ShowSelText = resGetString(ShowSelText, Nothing, Nothing, Nothing, Nothing, Nothing)
-                Dim ConfigString As String = substituteString(Values)
+                Dim ConfigString As String = Values
                 Dim SelectCombi As clFormHelper.ComboHelper
                 ' The config key is appended as the last field so btnOK_Click can save which view
                 ' was in use.
@@ -160,7 +160,7 @@ Public Class frmTaskList
         Static selDoerShort As String = ""
         Static selSupvID As String = "000000000000"
         Static selSupvShort As String = ""
-        Dim ConfigStr As String = _selectionConfigString
+        Dim ConfigStr As String = substituteString(_selectionConfigString)
         Dim AddText As String = ""
 
         ' The $selCus$ placeholder matches in any case. The dialog opens only when
@@ -497,7 +497,7 @@ Public Class frmTaskList
                                 betaLimit.ToShortDateString, Nothing, Nothing, Nothing, Nothing)
         End If
 
-        Dim newform As New frmAbout
+        Dim newform As New frmAbout(version, beta)
         Call newform.ShowDialog(Me)
         newform.Dispose()
     End Sub
