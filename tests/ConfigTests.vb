@@ -81,6 +81,14 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
+    Public Sub MessageBoxTitleIsTheProgramsName()
+        ' the tests run in xunit.console.exe
+        Using box As New frmCustMsgBox("main text", "")
+            Assert.Equal("xunit", box.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MoreThanOneForcedOrDefaultCustomerOrContractAborts()
         Dim output As String = Nothing
         Assert.Equal(1, RunWithSettings("force", "<ConfigValue name=""forceCustomer"">1</ConfigValue><ConfigValue name=""defaultContract"">2</ConfigValue>", output, "behind"))

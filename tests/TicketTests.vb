@@ -108,6 +108,17 @@ Public Class TicketTests
 
 
     <Fact>
+    Public Sub MailInTicketShowsItsTextAsSent()
+        mailAnalyseAndStore("Short: Can't open C:\data\{plan}.xls" & vbCrLf & "It's in C:\data\{x}" & vbCrLf & "Thanks", "a@b.example", "Help")
+        Dim tsk As String = CStr(selectRows("Task", "tskShort LIKE 'Can%plan%'", "tskTaskID").Rows(0)(0))
+        Using frm As New frmTaskDetail(tsk)
+            CType(frm, Form).Show()
+            Assert.Equal("Can´t open C:?data?(plan).xls", frm.txt_Short.Text)
+            Assert.Equal(New String() {"Received by mail", "From: a@b.example", "Subject: Help", "It's in C:\data\{x}", "Thanks"}, frm.txtbox_Problem.Lines)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PriorityTakesDigitsOnly()
         Using frm As New frmTaskDetail
             Dim onKeyPress As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)

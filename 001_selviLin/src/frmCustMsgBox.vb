@@ -66,9 +66,9 @@ Public Class frmCustMsgBox
         If _title Is Nothing Then
             cmd = System.Environment.GetCommandLineArgs
             title = cmd(0)
-            ' Example: "C:\apps\my.tool.exe" becomes "my". The path is cut up to the last
-            ' backslash, then everything from the first dot.
-            title = Regex.Replace(title, "^.*\\", "")
+            ' Example: "C:\apps\my.tool.exe" or "/apps/my.tool.exe" becomes "my". The path is cut
+            ' up to the last backslash or slash, then everything from the first dot.
+            title = Regex.Replace(title, "^.*[\\/]", "")
             title = Regex.Replace(title, "\..*$", "")
             Me.Text = title
         Else

@@ -72,8 +72,7 @@ Public Module modMailStore
 		' CRs are stripped so that ".*$" in the trigger regexes does not take a trailing CR into
 		' the title.
 		Dim mailCleaned As String = Text.RegularExpressions.Regex.Replace(_mailBody, "\r", "")
-		' The body and the prepended header text are each escaped once, separately.
-		mailCleaned = sqlifyString(mailCleaned)
+		' The body is kept as sent here; longtextInsert escapes it for the database.
 
 		Dim myMailText As String
 		myMailText = ""
@@ -82,7 +81,7 @@ Public Module modMailStore
         Dim myCust, myTaskC, myTaskID As String
 
 		If mailinTriggerShort = "" Then
-			myShortLine = sqlifyString(_mailSubject)
+			myShortLine = _mailSubject
 		Else
 			' If the trigger line is absent, the title stays empty and the subject is not used as
 			' a fallback.
@@ -101,11 +100,13 @@ Public Module modMailStore
 		If mailinAddSubject Then myMailText = myMailText & mailinHeaderSubject & IIf(mailinHeaderSubject = "", "", ": ") & _mailSubject & vbLf
 
 		' mail body
-		mailCleaned = sqlifyString(myMailText) & mailCleaned
+		mailCleaned = myMailText & mailCleaned
 
 		' truncate in memory
 		If mailCleaned.Length > 60000 Then mailCleaned = mailCleaned.Substring(0, 60000)
-		' Both limits count characters after escaping.
+		' The title is made safe as the ticket form stores one, keeping its length, so both limits
+		' count the characters as sent.
+		myShortLine = sqlifyStringLengthPreserving(myShortLine)
 		If myShortLine.Length > 50 Then myShortLine = myShortLine.Substring(0, 50)
 
 		' The returned value is stored as tskTextIdProblem.
