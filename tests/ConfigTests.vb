@@ -49,7 +49,7 @@ Public Class ConfigTests
         Dim output As String = Nothing
         Assert.Equal(0, RunChild(dir, output, "usercfg"))
         Assert.Equal(0, RunChild(dir, output, "usercfg"))
-        Assert.Contains("read: 123/77/abc", output)
+        Assert.Contains("read: 123/77/<a&b>", output)
         Assert.DoesNotContain("dbtype", File.ReadAllText(Path.Combine(dir, Environment.UserName & ".xml")).ToLower)
     End Sub
 

@@ -91,11 +91,28 @@ Public Class DbTests
         Assert.Equal(text, lt.Text)
         lt.Text = "second 'text'"
         longtextUpdate(lt)
+        Assert.Equal("second 'text'", longtextRead(id).Text)
+        ' the object keeps up with its own updates
+        lt.Text = "third"
+        longtextUpdate(lt)
+        Assert.Equal("third", longtextRead(id).Text)
+        Dim other As LongText = longtextRead(id)
+        longtextUpdate(other)
         Assert.Throws(Of AppExceptionRowChangedInMeantime)(Sub() longtextUpdate(lt))
-        lt = longtextRead(id)
-        Assert.Equal("second 'text'", lt.Text)
-        longtextDelete(lt)
+        longtextDelete(other)
         Assert.Null(longtextRead(id))
+    End Sub
+
+    <Fact>
+    Public Sub NewRowOfAKeyTableKeepsItsKey()
+        Dim tsk As String = rowInsert("Task", "tskTaskIDMain, tskStatus, tskShort", "'$id$', '-', 'keyed'")
+        Dim dt As DataTable = selectRows("MainTaskInfo", "mtiTaskID='" & tsk & "'")
+        Dim nr As DataRow = dt.NewRow
+        nr("mtiTaskID") = tsk
+        dt.Rows.Add(nr)
+        storeAllChanges("MainTaskInfo", dt)
+        Assert.Equal(tsk, dt.Rows(0)("mtiTaskID"))
+        Assert.Equal(1, selectRows("MainTaskInfo", "mtiTaskID='" & tsk & "'").Rows.Count)
     End Sub
 
     <Fact>

@@ -43,7 +43,7 @@ Public Module Harness
                 Else
                     setConfigValue("screenPosX", "", "123")
                     setConfigValue("columnWidth", "frmX.Col", "77")
-                    setConfigValue("lastEmployeeShort", "", "abc")
+                    setConfigValue("lastEmployeeShort", "", "<a&b>")
                     modConfig.userCfgWrite()
                 End If
                 Return 0
@@ -55,8 +55,16 @@ Public Module Harness
                 LogInAs("TestUser")
                 Dim frm As New frmTaskDetail
                 CType(frm, Form).Show()
-                Console.WriteLine(String.Format("doer={0}/{1} supv={2}/{3} cus={4}/{5} cct={6}", frm.cmb_Employee.Text, frm.cmb_Employee.Enabled, _
-                    frm.cmb_Supervisor.Text, frm.cmb_Supervisor.Enabled, frm.cmb_Customer.Text, frm.cmb_Customer.Enabled, frm.cmb_Contract.Text))
+                Console.WriteLine(String.Format("doer={0}/{1} supv={2}/{3} cus={4}/{5} cct={6} sts={7}", frm.cmb_Employee.Text, frm.cmb_Employee.Enabled, _
+                    frm.cmb_Supervisor.Text, frm.cmb_Supervisor.Enabled, frm.cmb_Customer.Text, frm.cmb_Customer.Enabled, frm.cmb_Contract.Text, frm.rowValues.getTskStatus))
+                Return 0
+            Case "noviews"
+                StartBehindLicence(False)
+                Dim lst As TaskListBehindLicence = OpenTaskList()
+                lst.btnOK.PerformClick()
+                AnswerNext(Of frmTaskDetail)(Sub(d) d.Close())
+                lst.btnNew.PerformClick()
+                Console.WriteLine("views " & lst.choiceSelect.Items.Count)
                 Return 0
             Case "osuser"
                 StartBehindLicence(False)

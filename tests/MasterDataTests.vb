@@ -97,6 +97,42 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
+    Public Sub ReleasingCtrlEndsTheCtrlClicks()
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim cus As String = rowInsert("Customer", "cusShort", "'mdCtrl'")
+        For Each frm As Form In New Form() {New frmClient, New frmContract("n", cus, "s"), New CustomerBehindLicence, New EmployeeBehindLicence}
+            Dim grid As DataGrid = frm.Controls.OfType(Of DataGrid).Single
+            Dim t As Type = frm.GetType
+            While t.GetField("ctrlKeyPress", flags) Is Nothing
+                t = t.BaseType
+            End While
+            GetType(Control).GetMethod("OnKeyDown", flags).Invoke(grid, New Object() {New KeyEventArgs(Keys.ControlKey Or Keys.Control)})
+            Assert.True(CBool(t.GetField("ctrlKeyPress", flags).GetValue(frm)), frm.Name)
+            ' the key-up of Ctrl itself carries no modifier any more
+            GetType(Control).GetMethod("OnKeyUp", flags).Invoke(grid, New Object() {New KeyEventArgs(Keys.ControlKey)})
+            Assert.False(CBool(t.GetField("ctrlKeyPress", flags).GetValue(frm)), frm.Name)
+            frm.Dispose()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ContractWithTicketsCannotBeDeleted()
+        Dim boxes As List(Of String) = CollectBoxes()
+        Dim cus As String = rowInsert("Customer", "cusShort", "'mdDelCus'")
+        Dim used As String = rowInsert("Contract", "cctShort, cctCustomerID", "'mdUsed', '" & cus & "'")
+        rowInsert("Contract", "cctShort, cctCustomerID", "'mdUnused', '" & cus & "'")
+        Dim tsk As String = rowInsert("Task", "tskTaskIDMain, tskStatus, tskShort", "'$id$', '-', 'mdContractTicket'")
+        rowInsert("MainTaskInfo", "mtiTaskID, mtiContractID", "'" & tsk & "', '" & used & "'")
+        Dim dt As DataTable = selectRows("Contract", "cctCustomerID='" & cus & "'", "", "cctShort")
+        Dim grid As New DataGrid
+        grid.SetDataBinding(dt, "")
+        Dim helper As New clFormHelper("frmContract", grid, "Contract")
+        Assert.True(helper.checkDelete(dt.Rows(0)))
+        Assert.False(helper.checkDelete(dt.Rows(1)))
+        Assert.StartsWith("This row cannot be deleted: tickets refer to it." & vbLf, boxes.Single)
+    End Sub
+
+    <Fact>
     Public Sub EmployeePasswordIsMaskedStoredEncodedAndLogsIn()
         Using frm As New EmployeeBehindLicence
             CType(frm, Form).Show()

@@ -67,9 +67,10 @@ Public Class SwitchTests
         Dim output As String = Nothing
         Dim dir As String = RunAuto("1", "Text|frmLogin|txtName|TestUser" & vbLf & "ClkB|frmLogin|btnOk" & vbLf & "Slep|3000" & vbLf & _
             "ClkB|frmTaskList|mnu_Detail" & vbLf & "Slep|3000" & vbLf & "Text|frmTaskDetail|txt_Short|typed by the driver" & vbLf & _
-            "ClkB|frmTaskDetail|btnOk" & vbLf & "Slep|1000" & vbLf & "Term|done" & vbLf, 0, output)
+            "ClkB|frmTaskDetail|btnOk" & vbLf & "Slep|1000" & vbLf & "Term" & vbLf & "Term|done" & vbLf, 0, output)
         Dim cmdOut As String = File.ReadAllText(Path.Combine(dir, "KLV", "test1", "t_CmdOut"))
         Assert.Contains("Testcmd: Text|frmTaskDetail|txt_Short|typed by the driver", cmdOut)
+        Assert.Matches("clTestDriver: Terminated by Command  \r?\n", cmdOut)
         Assert.Contains("clTestDriver: Terminated by Command  done", cmdOut)
         Assert.DoesNotContain(" E *Test*", cmdOut)
         Dim log As String = File.ReadAllText(Path.Combine(dir, "run", "here", "calratorHelp.to"), Text.Encoding.GetEncoding(1252))

@@ -83,6 +83,33 @@ Public Class TicketTests
         End Using
     End Sub
 
+    Private Shared Sub ExecSql(ByVal sql As String)
+        Dim conn As Object = GetType(modDB).GetField("dbConn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Dim cmd As Object = Activator.CreateInstance(conn.GetType.Assembly.GetType("System.Data.OleDb.OleDbCommand"), sql, conn)
+        cmd.ExecuteNonQuery()
+    End Sub
+
+    <Fact>
+    Public Sub NewTicketStaysNewWhenTheDatabaseRefusesIt()
+        Dim boxes As List(Of String) = CollectBoxes()
+        ExecSql("CREATE TRIGGER refuseMti BEFORE INSERT ON MainTaskInfo BEGIN SELECT RAISE(ABORT, 'refused'); END")
+        Using frm As New frmTaskDetail
+            CType(frm, Form).Show()
+            frm.txt_Short.Text = "refused once"
+            Try
+                frm.btnStore.PerformClick()
+            Finally
+                ExecSql("DROP TRIGGER refuseMti")
+            End Try
+            Assert.Equal("The database refused the change.", boxes.Single)
+            Assert.Equal(0, selectRows("Task", "tskShort='refused once'").Rows.Count)
+            Assert.True(frm.rowValues.getNewTask)
+            frm.txt_Short.Text = "refused once"
+            frm.btnStore.PerformClick()
+        End Using
+        Assert.Equal(1, selectRows("Task", "tskShort='refused once'").Rows.Count)
+    End Sub
+
     <Fact>
     Public Sub FinishNeedsASolutionThenLocksTheTicket()
         Dim boxes As List(Of String) = CollectBoxes()
@@ -188,6 +215,7 @@ Public Class TicketTests
         Assert.Equal(main, subsub("tskTaskIDMain"))
         Using lst As TaskListBehindLicence = OpenTaskList()
             lst.choiceSelect.SelectedIndex = 2
+            CType(lst.grdTaskList.DataSource, DataTable).DefaultView.Sort = "tskShort DESC"
             GridPosition(lst.grdTaskList, subId, "tskTaskID")
             Dim opened As String = Nothing
             AnswerNext(Of frmTaskTree)(Sub(tree)
@@ -202,6 +230,8 @@ Public Class TicketTests
                                                                             d.Close()
                                                                         End Sub)
                                            tree.btn_Detail.PerformClick()
+                                           ' the tree is built again around the ticket just opened
+                                           Assert.Equal("tree subsub", tree.TreeView1.SelectedNode.Text)
                                            tree.Close()
                                        End Sub)
             lst.mnu_Tree.PerformClick()
@@ -214,7 +244,7 @@ Public Class TicketTests
         Dim tsk As String = NewTicket("work")
         Using frm As New frmTaskDetail(tsk)
             CType(frm, Form).Show()
-            For Each minutes As String In New String() {"30", "45"}
+            For Each minutes As String In New String() {"30", "45", ""}
                 AnswerNext(Of frmWorkUnit)(Sub(w)
                                                w.txt_WorkTime.Text = minutes
                                                w.txt_Title.Text = "unit " & minutes
@@ -249,6 +279,34 @@ Public Class TicketTests
         Assert.Contains("doer=doerF/False supv=doerF/False cus=cusF/False cct=", output)
         Assert.Equal(0, RunWithSettings("default", "<ConfigValue name=""defaultDoer"">2</ConfigValue><ConfigValue name=""defaultContract"">1</ConfigValue>", output, "newdetail"))
         Assert.Contains("doer=doerF/True supv=/True cus=cusF/True cct=cctF", output)
+    End Sub
+
+    <Fact>
+    Public Sub RequiredCustomerLeavesANewTicketUnassigned()
+        Dim output As String = Nothing
+        Assert.Equal(0, RunWithSettings("assign", "<ConfigValue name=""assignCustomer"">True</ConfigValue><ConfigValue name=""defaultDoer"">2</ConfigValue>", output, "newdetail"))
+        Assert.Contains("doer=doerF/True supv=/True cus=/True cct= sts=-", output)
+    End Sub
+
+    <Fact>
+    Public Sub ListWithoutViewsTakesOkAndNew()
+        Dim dir As String = NewDir("noviews")
+        Dim cfg As String = File.ReadAllText(Path.Combine(BinDir, "Config.Xml"))
+        File.WriteAllText(Path.Combine(dir, "Config.Xml"), Text.RegularExpressions.Regex.Replace(cfg, "<ConfigValue name=""TaskOverviewSelect"".*", ""))
+        Dim output As String = Nothing
+        Assert.Equal(0, RunChild(dir, output, "noviews"))
+        Assert.Contains("views 0", output)
+    End Sub
+
+    <Fact>
+    Public Sub SubTicketOfAnEmptyListIsNotAvailable()
+        Dim boxes As List(Of String) = CollectBoxes()
+        rowInsert("Employee", "empShort", "'noTickets'")
+        Using lst As TaskListBehindLicence = OpenTaskList("noTickets")
+            Assert.Equal(0, CType(lst.grdTaskList.DataSource, DataTable).Rows.Count)
+            CType(lst.grdTaskList.ContextMenu, frmContextMenu).subItem.PerformClick()
+            Assert.Equal(resGetString("#notAvail"), boxes.Single)
+        End Using
     End Sub
 
     <Fact>

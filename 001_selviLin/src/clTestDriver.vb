@@ -251,12 +251,13 @@ Public Class clTestDriver
         Try
             processTestFile()
             tdLog("clTestDriver:" & testFilePath & ": End (EOF)")
-            FileClose(logFileNr)
         Catch ex As Exception
             ' Every exception from a command ends here, including the one from tdAbort. The
             ' message box waits for a click before the application is closed.
             tdLogFull("E", "Exception in TesterMain: " & ex.ToString)
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "Exception in TesterMain")
+        Finally
+            FileClose(logFileNr)
         End Try
         ' Reached after success and after an error, so the application shuts down whenever the
         ' script ends.
@@ -296,14 +297,17 @@ Public Class clTestDriver
         Catch ex As System.IO.FileNotFoundException
             tdAbort("TestCommandFile not found: " & testFilePath)
         End Try
-        While EOF(testFileNr) = False
-            myLine = LineInput(testFileNr)
-            ' actLineNr counts every line read, including blank and comment-only lines, so it
-            ' matches the line number shown in an editor.
-            actLineNr += 1
-            process1Line(myLine)
-        End While
-        FileClose(testFileNr)
+        Try
+            While EOF(testFileNr) = False
+                myLine = LineInput(testFileNr)
+                ' actLineNr counts every line read, including blank and comment-only lines, so it
+                ' matches the line number shown in an editor.
+                actLineNr += 1
+                process1Line(myLine)
+            End While
+        Finally
+            FileClose(testFileNr)
+        End Try
     End Sub
 
     '-----------------------------------------------------------------------------------
@@ -343,7 +347,7 @@ Public Class clTestDriver
         Select Case myStrings(0).Trim
             Case "Term"
                 ' The optional second part is logged as the reason for terminating.
-                tdLog("clTestDriver: Terminated by Command  " & CStr(IIf(myStrings.Length > 1, myStrings(1).Trim, "")))
+                tdLog("clTestDriver: Terminated by Command  " & If(myStrings.Length > 1, myStrings(1).Trim, ""))
                 exitApplication()
                 ' Application.Exit does not stop this thread. The pause gives the forms time
                 ' to close before the next line is read.
@@ -478,9 +482,9 @@ Public Class clTestDriver
         ' go to whichever window has the input focus.
         sndForm = findForm("SndF", _form)
 
-        'focus the first registered form
+        'focus the first registered form, on the forms' own thread
         Dim myMeths As MethodInfo = CType(myForm.GetType.GetMethod("Focus", BindingFlags.Public Or BindingFlags.Instance), MethodInfo)
-        myMeths.Invoke(myForm, New Object() {})
+        sndForm.Invoke(New myDel(Sub() myMeths.Invoke(myForm, New Object() {})))
 
         Application.DoEvents()
         ' SendWait returns only after the keys have been processed, so the next command sees

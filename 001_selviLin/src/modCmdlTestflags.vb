@@ -52,7 +52,7 @@ Public Module modCmdlTestflags
 
                 ' The next argument is the test name and is skipped by the loop.
                 argc += 1
-                TautoName = allArgs(argc)
+                If argc < allArgs.Length Then TautoName = allArgs(argc)
 
                 ' Paths are relative to the working directory. For example, name 3 gives
                 ' ..\..\KLV\test3\t_DbIn.
@@ -66,7 +66,7 @@ Public Module modCmdlTestflags
 
                 ' The next argument is the name and is skipped by the loop.
                 argc += 1
-                TdbskrName = allArgs(argc)
+                If argc < allArgs.Length Then TdbskrName = allArgs(argc)
             End If
         Next argc
     End Sub

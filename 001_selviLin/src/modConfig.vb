@@ -528,7 +528,7 @@ Public Module modConfig
             If CType(AllowedKeys.Item(keyName), AllowedKeyElement).allowUser Then
                 ' getValue writes Booleans as "True" or "False", which CBool reads back when the
                 ' file is loaded again.
-                userCfgFileContent &= "<ConfigValue name=" & quote & keyName & quote & " item=" & quote & keyItem.ItemCaseSensitive & quote & ">" & keyItem.getValue & "</ConfigValue>" & Environment.NewLine
+                userCfgFileContent &= "<ConfigValue name=" & quote & keyName & quote & " item=" & quote & Security.SecurityElement.Escape(keyItem.ItemCaseSensitive) & quote & ">" & Security.SecurityElement.Escape(keyItem.getValue) & "</ConfigValue>" & Environment.NewLine
             End If
         End While
         userCfgFileContent &= "</calratorConfig>"

@@ -124,10 +124,10 @@ Module modConfigXml
                     If (configTable.ContainsKey(key & "#" & item) = False) AndAlso Not key.Equals("") Then
                         Dim configValue As New XmlValues(key, item, value)
                         configTable.Add(key & "#" & item, configValue)
-                        value = ""
-                        key = ""
-                        item = ""
                     End If
+                    value = ""
+                    key = ""
+                    item = ""
             End Select
         Loop
     End Sub

@@ -354,11 +354,12 @@ Public Module modDB
     Public Function desqlifyString(ByVal _instring As String) As String
         ' Reverts a string stored with sqlifyString (doubled backslashes, smartquotes, escaped braces and nullterminations)
         Dim result As String = _instring
+        ' \0 first, and only where its backslash is not the second half of a doubled one
+        result = Regex.Replace(result, "(?<!\\)((?:\\\\)*)\\0", "$1" & vbNullChar)
         result = Regex.Replace(result, "\\\\", "\")
         result = Regex.Replace(result, "\\´", "'")
         result = Regex.Replace(result, "\\\{", "{")
         result = Regex.Replace(result, "\\\}", "}")
-        result = Regex.Replace(result, "\\0", vbNullChar)
         Return result
     End Function
 
@@ -414,9 +415,9 @@ Public Module modDB
         Next
         commit()
 
-        If meta.fieldAutoId <> "" And _datatable.Columns.Contains(meta.fieldAutoId) Then _datatable.Columns(meta.fieldAutoId).ReadOnly = False
-        If meta.fieldKeyId <> "" And _datatable.Columns.Contains(meta.fieldKeyId) Then _datatable.Columns(meta.fieldKeyId).ReadOnly = False
-        If meta.fieldRevision <> "" And _datatable.Columns.Contains(meta.fieldRevision) Then _datatable.Columns(meta.fieldRevision).ReadOnly = False
+        If meta.fieldAutoId <> "" And _datatable.Columns.Contains(meta.fieldAutoId) Then _datatable.Columns(meta.fieldAutoId).ReadOnly = True
+        If meta.fieldKeyId <> "" And _datatable.Columns.Contains(meta.fieldKeyId) Then _datatable.Columns(meta.fieldKeyId).ReadOnly = True
+        If meta.fieldRevision <> "" And _datatable.Columns.Contains(meta.fieldRevision) Then _datatable.Columns(meta.fieldRevision).ReadOnly = True
     End Sub
 
     '---------------------------------------------------------------------------------------------
@@ -435,6 +436,7 @@ Public Module modDB
     Public Sub longtextUpdate(ByVal _longtext As LongText)
         logStart("longtextUpdate", "", _longtext.getID & "/" & _longtext.getRev)
         rowUpdate("LongTextMain", _longtext.getID, _longtext.getRev, "ltxText='" & sqlifyString(_longtext.Text) & "'")
+        _longtext.Rev += 1
     End Sub
 
     '---------------------------------------------------------------------------------------------
@@ -554,7 +556,7 @@ Public Module modDB
         loadMetadata1File(New TableMeta("LongTextMain", CBool(modConfig.getConfigBool("TabIsClientSensitive", "LongTextMain")), "ltxTextID", False, "nA:ltxTextID, nR:ltxRev, s:ltxText"))
         loadMetadata1File(New TableMeta("IdFactory", False, "idfKey", False, "s:idfKey, n:idfValue, s:idfOwner"))
 
-        Dim mti As New TableMeta("MainTaskInfo", CBool(modConfig.getConfigBool("TabIsClientSensitive", "Task")), "mtiTaskID", True, "nR:mtiRev, nK:mtiTaskID, s:mtiCustomerID, s:mtiContractID, s:mtiEmployeeIDSupervisor")
+        Dim mti As New TableMeta("MainTaskInfo", CBool(modConfig.getConfigBool("TabIsClientSensitive", "Task")), "mtiTaskID", True, "nR:mtiRev, sK:mtiTaskID, s:mtiCustomerID, s:mtiContractID, s:mtiEmployeeIDSupervisor")
         mti.addJoin("Customer", "Customer", "mtiCustomerID=cusCustomerID")
         mti.addJoin("Supervisor", "xxx", "mtiCustomerID=cusCustomerID")
         loadMetadata1File(mti)
@@ -861,7 +863,7 @@ Public Module modDB
 
         If nameString = Nothing Then Throw New AppException("#errNewRowWithoutMatchingFields", _table)
         Dim id As String = rowInsert(_table, nameString.Substring(2), valueString.Substring(2))
-        _row.Item(CStr(IIf(_meta.fieldAutoId <> "", _meta.fieldAutoId, _meta.fieldKeyId))) = id
+        If _meta.fieldAutoId <> "" Then _row.Item(_meta.fieldAutoId) = id
         _row.Item(_meta.fieldRevision) = 1
         _row.AcceptChanges()
     End Sub
@@ -1515,7 +1517,7 @@ L1:
     Public Class LongText
         Public Text As String
         Private ID As String
-        Private Rev As Long
+        Friend Rev As Long
 
         Friend Sub New(ByVal _id As String, ByVal _rev As Long, ByVal _text As String)
             ID = _id

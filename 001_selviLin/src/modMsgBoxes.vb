@@ -5,7 +5,7 @@ Public Module modMsgBoxes
 	''' The main text is the short first level. The detail text goes to the expandable second level.
 	''' </summary>
 	Public Sub MsgBox2Level(ByVal _msgMain As String, Optional ByVal _msgDetail As String = "", Optional ByVal _ownerForm As System.Windows.Forms.IWin32Window = Nothing, Optional ByVal _sev As frmCustMsgBox.Severity = frmCustMsgBox.Severity.none)
-		frmCustMsgBox.show(_msgMain, _msgDetail, Nothing, Nothing, _sev, Nothing)
+		frmCustMsgBox.show(_msgMain, _msgDetail, Nothing, Nothing, _sev, _ownerForm)
 	End Sub
 
 	''' <summary>

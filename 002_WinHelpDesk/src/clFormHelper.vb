@@ -412,13 +412,13 @@ Friend Class clFormHelper
             Else : clientNr = "NULL"
             End If
 
-            ' A contract is blocked while a customer with its customer ID still exists.
-            Dim ds As DataTable = selectRows("Customer", _
-                             "cusCustomerID = '" & _
-                                    escapeValue(myRow.Item("cctCustomerID", DataRowVersion.Original)) & "'")
+            ' A contract is blocked while tickets refer to it.
+            Dim ds As DataTable = selectRows("MainTaskInfo", _
+                             "mtiContractID = '" & _
+                                    escapeValue(myRow.Item("cctContractID", DataRowVersion.Original)) & "'")
 
             If ds.Rows.Count > 0 Then
-                MsgBox2Level(resGetString("#errorHelperDelCustomer") & vbLf & recordToString(ds))
+                MsgBox2Level(resGetString("#errorHelperDelTask") & vbLf & recordToString(ds))
                 Return False
             End If
         End If
@@ -644,7 +644,7 @@ Friend Class clFormHelper
                         "cusCustomerID = '" & escapeValue(customer) & "'")
         frm.cmb_Customer.Items.Add(New ComboHelper(ds.Rows(0).Item("cusShort"), _
                                             ds.Rows(0).Item("cusCustomerID")))
-        frm.cmb_Customer.SelectedItem = ds.Rows(0).Item("cusShort")
+        frm.cmb_Customer.SelectedIndex = frm.cmb_Customer.FindString(ds.Rows(0).Item("cusShort"))
 
         frm.cmb_Customer.EndUpdate()
 
@@ -946,12 +946,10 @@ Friend Class clFormHelper
     '*************************************************************************
     Public Sub setStatus(ByVal frm As frmTaskDetail)
 
-        ' For customer and contract only Nothing counts as unassigned, so the "" that getDefaultNr
-        ' returns counts as assigned. For the employee both Nothing and "" count as unassigned.
-        ' For example, with no defaultCustomer setting the number is "" and cusAssigned becomes
-        ' True.
+        ' Nothing and "" both count as unassigned. For example, with no defaultCustomer setting
+        ' the number is "" and cusAssigned becomes False.
         If getConfigBool("assignCustomer", "") Then
-            If frm.rowValues.getCustomerNr Is Nothing Then
+            If frm.rowValues.getCustomerNr Is Nothing OrElse frm.rowValues.getCustomerNr.Equals("") Then
                 frm.rowValues.setTskStatus("-") : frm.rowValues.setCusAssigned(False)
             Else : frm.rowValues.setCusAssigned(True)
             End If
@@ -959,7 +957,7 @@ Friend Class clFormHelper
         End If
 
         If getConfigBool("assignContract", "") Then
-            If frm.rowValues.getContractNr Is Nothing Then
+            If frm.rowValues.getContractNr Is Nothing OrElse frm.rowValues.getContractNr.Equals("") Then
                 frm.rowValues.setTskStatus("-") : frm.rowValues.setConAssigned(False)
             Else : frm.rowValues.setConAssigned(True)
             End If

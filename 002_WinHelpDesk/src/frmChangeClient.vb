@@ -29,6 +29,7 @@ Public Class frmChangeClient
         If Me.cmbChangeClient.SelectedItem Is Nothing Then
             MsgBox2Level(resGetString("#errorActualClient"))
             logMsg(logSeverity.sevError, logClass.classDB, resGetString("#errorActualClient"))
+            clTestDriver.removeForm(Me)
             Me.Dispose(True)
             Throw New Exception
         End If
@@ -46,6 +47,8 @@ Public Class frmChangeClient
         ' Comparing a String with = Nothing is also true for an empty ID.
         If clientNr = Nothing Then
             MsgBox2Level(resGetString("#errorChangeClient", Nothing, Nothing, Nothing, Nothing, Nothing), "", Nothing)
+            ' The OK button's own DialogResult would close the dialog; it stays open.
+            Me.DialogResult = DialogResult.None
             Return
         End If
     End Sub

@@ -84,8 +84,8 @@ Public Class frmClient
         End Select
     End Sub
     Private Sub grdClient_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdClient.KeyUp
-        Select Case e.Modifiers
-            Case Keys.Control
+        Select Case e.KeyCode
+            Case Keys.ControlKey
                 ctrlKeyPress = False
         End Select
     End Sub

@@ -277,11 +277,16 @@ Public Class frmContextMenu
     End Sub
 
     ''' <summary>
-    ''' There is no empty-grid check here. rowNumber must point at an existing row in the view.
+    ''' As for detail and tree, an empty grid shows #notAvail. rowNumber must point at an existing
+    ''' row in the view.
     ''' </summary>
     Private Sub onSubTask(ByVal sender As Object, ByVal e As EventArgs)
         Dim taskNr As String
 
+        If CType(myGrid.DataSource, DataTable).Rows.Count = 0 Then
+            MsgBox2Level(resGetString("#notAvail"))
+            Return
+        End If
         taskNr = getIDofRow(rowNumber, "tskTaskID")
         Dim frmDetail As New frmTaskDetail(taskNr, True)
         frmDetail.ShowDialog()
@@ -314,7 +319,7 @@ Public Class frmContextMenu
                         'Leave Form if not on a Row
                         If .Row > CType(_myGrid.DataSource, DataTable).Rows.Count - 1 Then Exit Select
                         'Leave sub if a new or unchanged row
-                        If table.Rows(.Row).HasVersion(DataRowVersion.Original) = False Then Exit Select
+                        If table.DefaultView(.Row).Row.HasVersion(DataRowVersion.Original) = False Then Exit Select
                         If rowNumber.Equals(.Row) = False Then 'a new Line selected
                             ' With keyPress, a row that is already selected keeps the whole
                             ' selection and only becomes current. An unselected row replaces the
@@ -347,7 +352,7 @@ Public Class frmContextMenu
                         If .Row > CType(_myGrid.DataSource, DataTable).Rows.Count - 1 Then Exit Select
 
                         'Leave sub if a new or unchanged row
-                        If table.Rows(.Row).HasVersion(DataRowVersion.Original) = False Then Exit Select
+                        If table.DefaultView(.Row).Row.HasVersion(DataRowVersion.Original) = False Then Exit Select
 
                         If rowNumber.Equals(.Row) = False Then  'a new Line selected
                             If keyPress = True Then

@@ -19,7 +19,7 @@ Partial Public Class frmContract
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
-        If _customerName IsNot DBNull.Value Then
+        If _customerName <> "" Then
             paramInit(_customerName, _customerNr, _customerShort)
         Else
             paramInit("(null)", _customerNr, _customerShort)
@@ -136,8 +136,8 @@ Partial Public Class frmContract
         End If
     End Sub
     Private Sub grdContract_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdContract.KeyUp
-        Dim key As Keys = e.Modifiers
-        If key = Keys.Control Then
+        Dim key As Keys = e.KeyCode
+        If key = Keys.ControlKey Then
             ctrlKeyPress = False
         End If
     End Sub

@@ -189,9 +189,9 @@ Public Class frmCustomer
     End Sub
 
     Private Sub grdCustomer_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdCustomer.KeyUp
-        Dim myKey As System.Windows.Forms.Keys = e.Modifiers
+        Dim myKey As System.Windows.Forms.Keys = e.KeyCode
 
-        If myKey = Keys.Control Then
+        If myKey = Keys.ControlKey Then
             ctrlKeyPress = False
         End If
     End Sub

@@ -109,8 +109,8 @@ Public Class frmEmployee
 
 	Private Sub grdEmployee_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdEmployee.KeyUp
 
-		Select Case e.Modifiers
-			Case Keys.Control
+		Select Case e.KeyCode
+			Case Keys.ControlKey
 				ctrlKeyPress = False
 		End Select
 

@@ -186,7 +186,7 @@ Public Class frmTaskDetail
 
             rowValues.setContractNr(getConfigStr("forceContract", ""))
 
-            dt = modDB.selectRows("Contract", "cctCustomerID = '" _
+            dt = modDB.selectRows("Contract", "cctContractID = '" _
             & escapeQuotes(rowValues.getContractNr()) & "'", "", "cctShort", "")
 
             Dim r As DataRow
@@ -547,6 +547,8 @@ Public Class frmTaskDetail
         ' After the store, the row is reloaded and the form counts as existing, so work units can
         ' now be attached to its ID.
         storeAllChanges()
+        ' A new ticket whose store failed has no row and stays new.
+        If modDB.selectRows("Task", "tskTaskID = '" & escapeQuotes(rowValues.getTaskNr()) & "'", "", "", "").Rows.Count = 0 Then Exit Sub
 
         rowValues.setNewTask(False)
         rowValues.myConRow = modDB.selectRows("Task", "tskTaskID = '" & escapeQuotes(rowValues.getTaskNr()) & "'", "", "", "").Rows(0)
@@ -911,12 +913,14 @@ Public Class frmTaskDetail
         Catch ex As OleDbException
             sqlException = CType(ex, OleDbException)
 
-            ' A failed store of a new ticket removes the Task row that insertTask already created.
+            ' A failed store of a new ticket removes the Task row that insertTask already created,
+            ' so there is no row to reload and the ticket stays new.
             If rowValues.getNewTask() Then
                 modDB.rowDelete("Task", rowValues.getTaskNr(), rowValues.getRevNr())
+                MsgBox2Level(resGetString("#errorDbUpdate"), ex.ToString)
+            Else
+                exsistingInit(frmHelper.getConRow(Me))
             End If
-
-            exsistingInit(frmHelper.getConRow(Me))
 
             ' Rebuilds the form from the reloaded row. Both RTF boxes are cleared and, for an
             ' existing task, refilled from the stored texts, so edits in them are lost.
@@ -1015,9 +1019,8 @@ Public Class frmTaskDetail
 
 
         Try
-            ' Or evaluates both sides, so a Nothing contract throws on Equals and lands in the
-            ' catch below, which still appends null.
-            If rowValues.getContractNr() = Nothing Or rowValues.getContractNr.Equals("") Then
+            ' OrElse stops at a Nothing contract, so Equals is not called on it.
+            If rowValues.getContractNr() = Nothing OrElse rowValues.getContractNr.Equals("") Then
                 r &= "null, "
             Else
                 r = r & "'" & escapeQuotes(rowValues.getContractNr) & "', "
@@ -1029,9 +1032,8 @@ Public Class frmTaskDetail
         End Try
 
         Try
-            ' Same as for the contract: with a Nothing supervisor the Equals call throws, and the
-            ' catch appends null.
-            If rowValues.getSupervisorNr = Nothing Or rowValues.getSupervisorNr.Equals("") Then
+            ' Same as for the contract.
+            If rowValues.getSupervisorNr = Nothing OrElse rowValues.getSupervisorNr.Equals("") Then
                 r &= "null"
             Else
                 r = r & "'" & escapeQuotes(rowValues.getSupervisorNr) & "'"

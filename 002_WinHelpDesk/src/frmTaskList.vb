@@ -337,18 +337,21 @@ Public Class frmTaskList
         setConfigValue("screenPosY", "", CStr(Me.DesktopLocation.Y))
         Dim sel As clFormHelper.ComboHelper
         sel = CType(choiceSelect.SelectedItem, clFormHelper.ComboHelper)
-        Dim selVals As String = sel.ref
-        Dim selSplitted As String()
-        selSplitted = selVals.Split("|")
-        ' The last field of ref is the view's config key. fillMyCombo selects it again on the next
-        ' start.
-        setConfigValue("lastTaskOverviewSelect", "", selSplitted(selSplitted.Length - 1))
-        frmHelper.setValues()
+        ' With no views configured nothing is selected, and there is no view to remember.
+        If sel IsNot Nothing Then
+            Dim selVals As String = sel.ref
+            Dim selSplitted As String()
+            selSplitted = selVals.Split("|")
+            ' The last field of ref is the view's config key. fillMyCombo selects it again on the
+            ' next start.
+            setConfigValue("lastTaskOverviewSelect", "", selSplitted(selSplitted.Length - 1))
+        End If
+        If frmHelper IsNot Nothing Then frmHelper.setValues()
     End Sub
 
     Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
         Dim newform As frmTaskDetail
-        frmHelper.setValues()
+        If frmHelper IsNot Nothing Then frmHelper.setValues()
         newform = New frmTaskDetail
         newform.ShowInTaskbar = False
         Call newform.ShowDialog(Me)
@@ -426,7 +429,7 @@ Public Class frmTaskList
 
     Private Sub mnuEmployee_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEmployee.Click
         Dim newform As frmEmployee
-        frmHelper.setValues()
+        If frmHelper IsNot Nothing Then frmHelper.setValues()
 
         newform = New frmEmployee
 
@@ -438,7 +441,7 @@ Public Class frmTaskList
 
     Private Sub mnuClient_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuClients.Click
         Dim newform As frmClient
-        frmHelper.setValues()
+        If frmHelper IsNot Nothing Then frmHelper.setValues()
 
         newform = New frmClient
 
@@ -450,7 +453,7 @@ Public Class frmTaskList
 
     Private Sub mnuClientChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuChangeClient.Click
         Dim newform As frmChangeClient
-        frmHelper.setValues()
+        If frmHelper IsNot Nothing Then frmHelper.setValues()
 
         newform = New frmChangeClient
 
@@ -469,13 +472,14 @@ Public Class frmTaskList
 
     Private Sub mnuCustomer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCustomers.Click
         Dim newform As frmCustomer
-        frmHelper.setValues()
+        If frmHelper IsNot Nothing Then frmHelper.setValues()
 
         newform = New frmCustomer
 
         newform.ShowInTaskbar = False
 
         Call newform.ShowDialog(Me)
+        newform.Dispose()
     End Sub
 
 

@@ -123,9 +123,10 @@ Partial Class frmTaskTree
         Dim tdt As DataTable = CType(myGrid.DataSource, DataTable)
         Dim i As Integer
         ' Moves the grid's current row to the chosen ticket so that myInit rebuilds the tree
-        ' around it; if several rows match, the last one wins.
-        For i = 0 To tdt.Rows.Count - 1
-            If myRow("tskTaskID").Equals(tdt.Rows(i).Item("tskTaskID")) Then
+        ' around it; if several rows match, the last one wins. CurrentRowIndex counts rows of
+        ' the grid's DefaultView, so the view is searched.
+        For i = 0 To tdt.DefaultView.Count - 1
+            If myRow("tskTaskID").Equals(tdt.DefaultView(i).Item("tskTaskID")) Then
                 myGrid.CurrentRowIndex = i
             End If
         Next

@@ -128,7 +128,7 @@ Public Class frmWorkUnit
             'Create DB entry
             rowInsert("WorkUnit", _
                 "wunTaskID, wunWorkTime, wunTitle, wunText", _
-                "'" & Replace(taskNr, "'", "''") & "', " & CType(txt_WorkTime.Text, Long) & ", '" & sqlifyStringLengthPreserving(txt_Title.Text) & "', '" & sqlifyString(rtfBox.Rtf) & "'")
+                "'" & Replace(taskNr, "'", "''") & "', " & CLng(Val(txt_WorkTime.Text)) & ", '" & sqlifyStringLengthPreserving(txt_Title.Text) & "', '" & sqlifyString(rtfBox.Rtf) & "'")
             ' Ok has no DialogResult of its own, so setting it here is what closes the modal
             ' dialog.
             Me.DialogResult = DialogResult.OK
@@ -140,7 +140,7 @@ Public Class frmWorkUnit
                 ' Passing wunRev lets the update detect a row someone else changed. The message is
                 ' then shown, and DialogResult stays unset, so the dialog stays open with the
                 ' user's edits.
-                rowUpdate("WorkUnit", wunWorkUnitID, wunRev, "wunWorkTime=" & CType(txt_WorkTime.Text, Long) & _
+                rowUpdate("WorkUnit", wunWorkUnitID, wunRev, "wunWorkTime=" & CLng(Val(txt_WorkTime.Text)) & _
                     ", wunTitle='" & sqlifyStringLengthPreserving(txt_Title.Text) & _
                     "', wunText='" & sqlifyString(rtfBox.Rtf) & "'")
 
