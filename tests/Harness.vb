@@ -190,6 +190,13 @@ Public Module Harness
         Return RunChild(dir, output, args)
     End Function
 
+    ''' <summary>Runs a statement on modDB's own connection, as a database administrator would.</summary>
+    Public Sub ExecSql(ByVal sql As String)
+        Dim conn As Object = GetType(modDB).GetField("dbConn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Dim cmd As Object = Activator.CreateInstance(conn.GetType.Assembly.GetType("System.Data.OleDb.OleDbCommand"), sql, conn)
+        cmd.ExecuteNonQuery()
+    End Sub
+
     Public Function NewDir(ByVal name As String) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "whd-" & name & "-" & Guid.NewGuid().ToString("N").Substring(0, 8))
         Directory.CreateDirectory(dir)

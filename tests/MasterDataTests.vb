@@ -70,6 +70,26 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
+    Public Sub RefusedCustomerShowsTheDatabaseMessage()
+        Dim boxes As List(Of String) = CollectBoxes()
+        Using frm As New CustomerBehindLicence
+            CType(frm, Form).Show()
+            Dim dt As DataTable = CType(frm.grdCustomer.DataSource, DataTable)
+            Dim r As DataRow = dt.NewRow
+            r("cusShort") = "mdRefused"
+            dt.Rows.Add(r)
+            ExecSql("CREATE TRIGGER refuseCus BEFORE INSERT ON Customer BEGIN SELECT RAISE(ABORT, 'refused'); END")
+            Try
+                frm.btnStore.PerformClick()
+            Finally
+                ExecSql("DROP TRIGGER refuseCus")
+            End Try
+            Assert.StartsWith("The database refused the change.", boxes.Single)
+            Assert.Equal(-1, RowIndex(frm.grdCustomer, "cusShort", "mdRefused"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ContractsBelongToTheirCustomer()
         Dim cus As String = rowInsert("Customer", "cusShort, cusName", "'mdCon', 'with contracts'")
         Using frm As New CustomerBehindLicence

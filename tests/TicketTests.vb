@@ -83,12 +83,6 @@ Public Class TicketTests
         End Using
     End Sub
 
-    Private Shared Sub ExecSql(ByVal sql As String)
-        Dim conn As Object = GetType(modDB).GetField("dbConn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
-        Dim cmd As Object = Activator.CreateInstance(conn.GetType.Assembly.GetType("System.Data.OleDb.OleDbCommand"), sql, conn)
-        cmd.ExecuteNonQuery()
-    End Sub
-
     <Fact>
     Public Sub NewTicketStaysNewWhenTheDatabaseRefusesIt()
         Dim boxes As List(Of String) = CollectBoxes()
