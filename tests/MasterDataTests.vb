@@ -126,11 +126,12 @@ Public Class MasterDataTests
             While t.GetField("ctrlKeyPress", flags) Is Nothing
                 t = t.BaseType
             End While
+            Dim ctrlKeyPress As Reflection.FieldInfo = t.GetField("ctrlKeyPress", flags)
             GetType(Control).GetMethod("OnKeyDown", flags).Invoke(grid, New Object() {New KeyEventArgs(Keys.ControlKey Or Keys.Control)})
-            Assert.True(CBool(t.GetField("ctrlKeyPress", flags).GetValue(frm)), frm.Name)
+            Assert.True(CBool(ctrlKeyPress.GetValue(frm)), frm.Name)
             ' the key-up of Ctrl itself carries no modifier any more
             GetType(Control).GetMethod("OnKeyUp", flags).Invoke(grid, New Object() {New KeyEventArgs(Keys.ControlKey)})
-            Assert.False(CBool(t.GetField("ctrlKeyPress", flags).GetValue(frm)), frm.Name)
+            Assert.False(CBool(ctrlKeyPress.GetValue(frm)), frm.Name)
             frm.Dispose()
         Next
     End Sub

@@ -547,11 +547,12 @@ Public Class frmTaskDetail
         ' After the store, the row is reloaded and the form counts as existing, so work units can
         ' now be attached to its ID.
         storeAllChanges()
+        Dim stored As DataTable = modDB.selectRows("Task", "tskTaskID = '" & escapeQuotes(rowValues.getTaskNr()) & "'", "", "", "")
         ' A new ticket whose store failed has no row and stays new.
-        If modDB.selectRows("Task", "tskTaskID = '" & escapeQuotes(rowValues.getTaskNr()) & "'", "", "", "").Rows.Count = 0 Then Exit Sub
+        If stored.Rows.Count = 0 Then Exit Sub
 
         rowValues.setNewTask(False)
-        rowValues.myConRow = modDB.selectRows("Task", "tskTaskID = '" & escapeQuotes(rowValues.getTaskNr()) & "'", "", "", "").Rows(0)
+        rowValues.myConRow = stored.Rows(0)
 
         If Not btn_wuNew.Enabled = True Then
             btn_wuNew.Enabled = True

@@ -19,7 +19,8 @@ Public Class frmTaskList
 
     Private myContext As frmContextMenu
     ''' <summary>
-    ''' frmHelper is created only in choiceSelect_SelectedIndexChanged and btnRefresh_Click.
+    ''' frmHelper is created in choiceSelect_SelectedIndexChanged, btnRefresh_Click and, with no
+    ''' views configured, fillMyCombo.
     ''' </summary>
     Private frmHelper As clFormHelper = Nothing
     Private licMgr As calratorLicMgr
@@ -122,6 +123,7 @@ Public Class frmTaskList
             ' With no views there is no selection, so RefreshGrid falls back to the employee's own
             ' tasks sorted by tskPriority.
             RefreshGrid(False)
+            frmHelper = New clFormHelper(Me.Name, grdTaskList, "Task", Nothing)
         End Try
     End Sub
 
@@ -346,12 +348,12 @@ Public Class frmTaskList
             ' next start.
             setConfigValue("lastTaskOverviewSelect", "", selSplitted(selSplitted.Length - 1))
         End If
-        If frmHelper IsNot Nothing Then frmHelper.setValues()
+        frmHelper.setValues()
     End Sub
 
     Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
         Dim newform As frmTaskDetail
-        If frmHelper IsNot Nothing Then frmHelper.setValues()
+        frmHelper.setValues()
         newform = New frmTaskDetail
         newform.ShowInTaskbar = False
         Call newform.ShowDialog(Me)
@@ -429,7 +431,7 @@ Public Class frmTaskList
 
     Private Sub mnuEmployee_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEmployee.Click
         Dim newform As frmEmployee
-        If frmHelper IsNot Nothing Then frmHelper.setValues()
+        frmHelper.setValues()
 
         newform = New frmEmployee
 
@@ -441,7 +443,7 @@ Public Class frmTaskList
 
     Private Sub mnuClient_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuClients.Click
         Dim newform As frmClient
-        If frmHelper IsNot Nothing Then frmHelper.setValues()
+        frmHelper.setValues()
 
         newform = New frmClient
 
@@ -453,7 +455,7 @@ Public Class frmTaskList
 
     Private Sub mnuClientChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuChangeClient.Click
         Dim newform As frmChangeClient
-        If frmHelper IsNot Nothing Then frmHelper.setValues()
+        frmHelper.setValues()
 
         newform = New frmChangeClient
 
@@ -472,7 +474,7 @@ Public Class frmTaskList
 
     Private Sub mnuCustomer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCustomers.Click
         Dim newform As frmCustomer
-        If frmHelper IsNot Nothing Then frmHelper.setValues()
+        frmHelper.setValues()
 
         newform = New frmCustomer
 
