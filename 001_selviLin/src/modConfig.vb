@@ -348,13 +348,13 @@ Public Module modConfig
 	End Function
 	Public Function substituteString(ByVal _str As String) As String
 		' substitute Runtime-Config-Strings
-		Dim testString As String = _str
+		Dim result As String = _str
 		' Placeholders match regardless of case, so "$MEID$" and "$meid$" are both replaced. An
 		' unset value replaces its placeholder with "".
-		testString = Regex.Replace(testString, "(?i)\$meID\$", getConfigStr("actualEmployeeID"))
-		testString = Regex.Replace(testString, "(?i)\$meName\$", getConfigStr("actualEmployeeShort"))
-		testString = Regex.Replace(testString, "(?i)\$client\$", getConfigStr("actualClient"))
-		Return testString
+		result = Regex.Replace(result, "(?i)\$meID\$", getConfigStr("actualEmployeeID"))
+		result = Regex.Replace(result, "(?i)\$meName\$", getConfigStr("actualEmployeeShort"))
+		result = Regex.Replace(result, "(?i)\$client\$", getConfigStr("actualClient"))
+		Return result
 	End Function
 	Public Sub checkConfigAllowed(ByVal _key As String, ByVal _type As Char, Optional ByVal _source As ConfigSource = ConfigSource.csUnknown)
 		If Not AllowedKeys.ContainsKey(_key.ToLower) Then
@@ -406,25 +406,25 @@ Public Module modConfig
 		If ConfigValues.ContainsKey(hashKey) Then
 			ConfigValues.Remove(hashKey)
 		End If
-		Dim numberAux As String = ""
+		Dim typeName As String = ""
 		Try
 			Select Case allowedKey.dataType
 				Case "B"c
-					numberAux = "Boolean"
+					typeName = "Boolean"
 					Dim newBool As Boolean
 					newBool = CBool(newVal)
 					ConfigValues.Add(hashKey, New ConfigElement(_item, newBool))
 				Case "I"c
-					numberAux = "Integer"
+					typeName = "Integer"
 					Dim newInt As Integer
 					newInt = CInt(newVal)
 					ConfigValues.Add(hashKey, New ConfigElement(_item, newInt))
 				Case "S"c
-					numberAux = "String"
+					typeName = "String"
 					ConfigValues.Add(hashKey, New ConfigElement(_item, newVal))
 			End Select
 		Catch e As Exception
-			AbortApp("#errConfigWrongValue", _key, _item, _val, numberAux)
+			AbortApp("#errConfigWrongValue", _key, _item, _val, typeName)
 		End Try
 
 	End Sub

@@ -183,8 +183,6 @@ Module modConfigXml
 
         schema.Compile(New ValidationEventHandler(AddressOf ValidationCallBack))
 
-        Dim nsmgr As XmlNamespaceManager = New XmlNamespaceManager(New NameTable())
-        nsmgr.AddNamespace("xs", "http://www.w3.org/2001/XMLSchema")
         Return schema
     End Function
 

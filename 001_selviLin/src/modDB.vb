@@ -78,7 +78,7 @@ Public Module modDB
         Dim meta As TableMeta = getMetaData(_table)
         rowVerify(meta, _id, _rev)
 
-        Dim fullSetstring As Object
+        Dim fullSetstring As String
         fullSetstring = _setString & IIf(_setString = "", "", ", ")
         fullSetstring = "UPDATE " & _table & " SET " & fullSetstring & meta.fieldRevision & "="
         Dim sqlCmdString As String = fullSetstring & (_rev + 1).ToString & " WHERE " & meta.sqlIdWhere(_id, True) & meta.fieldRevision & "=" & _rev.ToString
@@ -234,7 +234,7 @@ Public Module modDB
         Dim joinMainCustomer As Boolean = False
         Dim joinMainContract As Boolean = False
         Dim joinMainSupervisor As Boolean = False
-        Dim jonDoerEmployee As Boolean = False
+        Dim joinDoerEmployee As Boolean = False
 
         'foreach name (in fields) test, if a 'join' is needed
         For i = 0 To fields.Length - 1
@@ -246,7 +246,7 @@ Public Module modDB
                 ElseIf Regex.IsMatch(fields(i), "(?i)^superemp") Then
                     joinMainSupervisor = True : joinMainTaskInfo = True
                 ElseIf Regex.IsMatch(fields(i), "(?i)^doeremp") Then
-                    jonDoerEmployee = True
+                    joinDoerEmployee = True
                 ElseIf Regex.IsMatch(fields(i), "(?i)^mti") Then
                     joinMainTaskInfo = True
                 ElseIf fields(i) <> "" Then
@@ -270,7 +270,7 @@ Public Module modDB
         If joinMainSupervisor Then
             tables = "(" & tables & " LEFT JOIN superEmployee ON mainTaskInfo.mtiEmployeeIDsupervisor=superEmployee.superEmpEmployeeID)"
         End If
-        If jonDoerEmployee Then
+        If joinDoerEmployee Then
             tables = "(" & tables & " LEFT JOIN doerEmployee ON Task.tskEmployeeIDdoer=doerEmployee.doerEmpEmployeeID)"
         End If
 
@@ -513,14 +513,14 @@ Public Module modDB
         '
         'Encode the PW made from user input and return the encoded string
 
-        Dim myradix As String = "1"
+        Dim encodedPw As String = "1"
 
-        Dim enCompare(4) As Integer ' Array of 5 key numbers (placeholder values)
-        enCompare(0) = 155
-        enCompare(1) = 244
-        enCompare(2) = 88
-        enCompare(3) = 22
-        enCompare(4) = 149
+        Dim pwKey(4) As Integer ' Array of 5 key numbers
+        pwKey(0) = 155
+        pwKey(1) = 244
+        pwKey(2) = 88
+        pwKey(3) = 22
+        pwKey(4) = 149
 
         Dim i As Integer
         Dim myChar As Integer
@@ -528,15 +528,15 @@ Public Module modDB
         For i = 0 To _pw.Length - 1
             myChar = Asc(_pw.Chars(i))
             myChar = myChar And &HFF
-            myChar = myChar Xor enCompare(i Mod enCompare.Length)
+            myChar = myChar Xor pwKey(i Mod pwKey.Length)
             myHexstring = "00" & Hex(myChar)
             myHexstring = myHexstring.Substring(myHexstring.Length - 2)
-            myradix &= myHexstring
+            encodedPw &= myHexstring
         Next
 
         'the first char is the codeId
 
-        Return myradix
+        Return encodedPw
 
     End Function
 
@@ -1386,49 +1386,49 @@ L0:
     '---------------------------------------------------------------------------------------------
     Private Sub testLoadDB1Line(ByVal _line As String)
 
-        Dim collUp() As String = Split(_line, "#") ' Nur zur besseren Übersichtlichkeit beim Entwickeln
-        Dim collDown As String = collUp(0).Trim
-        If collDown = "" Then Exit Sub
+        Dim parts() As String = Split(_line, "#") ' Nur zur besseren Übersichtlichkeit beim Entwickeln
+        Dim cmdLine As String = parts(0).Trim
+        If cmdLine = "" Then Exit Sub
 
         On Error GoTo L1
 
         'Go ahead in cathing the exception itself
         Dim logExceptionMarked As Boolean = False
         'Check, if exception is expected
-        collUp = Split(collDown, "|")
-        If collUp(0).Trim.Substring(0, 1) = "!" Then
-            collUp(0) = collUp(0).Trim.Substring(1)
+        parts = Split(cmdLine, "|")
+        If parts(0).Trim.Substring(0, 1) = "!" Then
+            parts(0) = parts(0).Trim.Substring(1)
             logExceptionMarked = True
         End If
-        If collUp(0).Trim = "rI" Then               '_table, _names, _values As String) As String
-            rowInsert(collUp(1), collUp(2), collUp(3))
-        ElseIf collUp(0).Trim = "rD" Then           '_table, _id As String, _rev As Long
-            rowDelete(collUp(1), collUp(2), CLng(collUp(3)))
-        ElseIf collUp(0).Trim = "rU" Then           '_table, _id As String, _rev As Long, _setString As String)
-            rowUpdate(collUp(1), collUp(2), CLng(collUp(3)), collUp(4))
-        ElseIf collUp(0).Trim = "rS" Then           '_table, where, fields, order As String
-            Dim myWhere As String = CStr(IIf(collUp.Length > 2, collUp(2).Trim, ""))
-            Dim myFields As String = CStr(IIf(collUp.Length > 3, collUp(3).Trim, ""))
-            Dim myOrder As String = CStr(IIf(collUp.Length > 4, collUp(4).Trim, ""))
+        If parts(0).Trim = "rI" Then               '_table, _names, _values As String) As String
+            rowInsert(parts(1), parts(2), parts(3))
+        ElseIf parts(0).Trim = "rD" Then           '_table, _id As String, _rev As Long
+            rowDelete(parts(1), parts(2), CLng(parts(3)))
+        ElseIf parts(0).Trim = "rU" Then           '_table, _id As String, _rev As Long, _setString As String)
+            rowUpdate(parts(1), parts(2), CLng(parts(3)), parts(4))
+        ElseIf parts(0).Trim = "rS" Then           '_table, where, fields, order As String
+            Dim myWhere As String = CStr(IIf(parts.Length > 2, parts(2).Trim, ""))
+            Dim myFields As String = CStr(IIf(parts.Length > 3, parts(3).Trim, ""))
+            Dim myOrder As String = CStr(IIf(parts.Length > 4, parts(4).Trim, ""))
             Dim dbTab As DataTable = Nothing
-            dbTab = selectRows(collUp(1), myWhere, myFields, myOrder, "")
-            If dbTab IsNot Nothing Then testDumpDBdataTable(dbTab, "rS>" & collUp(1) & ":", "TestRead " & collUp(1))
-        ElseIf collUp(0).Trim = "lI" Then           '_text As String) As String
-            longtextInsert(collUp(1))
-        ElseIf collUp(0).Trim = "lR" Then           '_textid As String) As LongText
+            dbTab = selectRows(parts(1), myWhere, myFields, myOrder, "")
+            If dbTab IsNot Nothing Then testDumpDBdataTable(dbTab, "rS>" & parts(1) & ":", "TestRead " & parts(1))
+        ElseIf parts(0).Trim = "lI" Then           '_text As String) As String
+            longtextInsert(parts(1))
+        ElseIf parts(0).Trim = "lR" Then           '_textid As String) As LongText
             Dim tx As LongText = Nothing
-            tx = longtextRead(collUp(1))
+            tx = longtextRead(parts(1))
             If tx IsNot Nothing Then logTest("longtext read: " & tx.Text)
-        ElseIf collUp(0).Trim = "lU" Then           '_longtext As LongText
+        ElseIf parts(0).Trim = "lU" Then           '_longtext As LongText
             Dim tx As LongText = Nothing
-            tx = longtextRead(collUp(1))
-            If tx IsNot Nothing Then tx.Text = collUp(2) : longtextUpdate(tx)
-        ElseIf collUp(0).Trim = "lD" Then           'longtext: _longtext As LongText)
+            tx = longtextRead(parts(1))
+            If tx IsNot Nothing Then tx.Text = parts(2) : longtextUpdate(tx)
+        ElseIf parts(0).Trim = "lD" Then           'longtext: _longtext As LongText)
             Dim tx As LongText = Nothing
-            tx = longtextRead(collUp(1))
+            tx = longtextRead(parts(1))
             If tx IsNot Nothing Then longtextDelete(tx)
-        ElseIf collUp(0).Trim = "Sql" Then
-            Dim sqlCmdstring As String = collUp(1)
+        ElseIf parts(0).Trim = "Sql" Then
+            Dim sqlCmdstring As String = parts(1)
             logDo("sql: " & sqlCmdstring)
             Dim sqlCmd As New OleDbCommand(sqlCmdstring, dbConn)
             sqlCmd.ExecuteNonQuery()
@@ -1577,10 +1577,10 @@ L1:
             If _list = "" Then
                 ReDim fieldArray(-1)
             Else
-                Dim leftFields() As String = Regex.Split(_list.Trim, " *, *")
-                ReDim Me.fieldArray(leftFields.Length - 1)
-                For i = 0 To leftFields.Length - 1
-                    fieldArray(i) = New FieldMeta(leftFields(i))
+                Dim fieldSpecs() As String = Regex.Split(_list.Trim, " *, *")
+                ReDim Me.fieldArray(fieldSpecs.Length - 1)
+                For i = 0 To fieldSpecs.Length - 1
+                    fieldArray(i) = New FieldMeta(fieldSpecs(i))
                     If fieldArray(i).isAutoIdField Then fieldAutoId = fieldArray(i).Name
                     If fieldArray(i).isRevisionField Then fieldRevision = fieldArray(i).Name
                     If fieldArray(i).isKeyIdField Then fieldKeyId = fieldArray(i).Name

@@ -3,7 +3,7 @@ Imports System.Data
 Public Module modMailStore
 	Private configAlreadyLoaded As Boolean = False
 	Private mailInPriority As Integer = 0
-	Private defaultTargetDate As Integer = 0
+	Private defaultTargetTime As Integer = 0
 	Private forceContract As String = "", forceCustomer As String = "", forceSupervisor As String = ""
 	Private mailinAddFrom As Boolean = False
 	Private mailinAddSubject As Boolean = False
@@ -23,7 +23,7 @@ Public Module modMailStore
 		mailInPriority = getConfigInt("mailInPriority", "")
 		' The target date is the entry time plus this many minutes. For example, 1440 gives one
 		' day later.
-		defaultTargetDate = getConfigInt("defaultTargetTime", "")
+		defaultTargetTime = getConfigInt("defaultTargetTime", "")
 
 		mailinAddFrom = getConfigBool("mailinAddFrom", "")
 		mailinAddSubject = getConfigBool("mailinAddSubject", "")
@@ -68,7 +68,7 @@ Public Module modMailStore
 
 		loadConfig()
 
-		Dim myShort As String
+		Dim myTextId As String
 		' CRs are stripped so that ".*$" in the trigger regexes does not take a trailing CR into
 		' the title.
 		Dim mailCleaned As String = Text.RegularExpressions.Regex.Replace(_mailBody, "\r", "")
@@ -78,7 +78,7 @@ Public Module modMailStore
 		myMailText = ""
 
 		Dim myShortLine As String = ""
-        Dim myCust, myTaskC, myTaskID As String
+        Dim myValues, myColumns, myTaskID As String
 
 		If mailinTriggerShort = "" Then
 			myShortLine = _mailSubject
@@ -110,31 +110,31 @@ Public Module modMailStore
 		If myShortLine.Length > 50 Then myShortLine = myShortLine.Substring(0, 50)
 
 		' The returned value is stored as tskTextIdProblem.
-		myShort = longtextInsert(mailCleaned)
+		myTextId = longtextInsert(mailCleaned)
 
 		' Store in db
-		myTaskID = rowInsert("Task", "tskTaskIdMain, tskStatus, tskShort, tskPriority, tskTextIdProblem, tskDateEntered, tskDateTarget", "'$id$', '-', '" & myShortLine & "', " & mailInPriority & ", '" & myShort & "',#" & Format(Now(), "MM\/dd\/yyyy HH:mm:ss") & "#, #" & Format(Now().AddMinutes(defaultTargetDate), "MM\/dd\/yyyy HH:mm:ss") & "#")
+		myTaskID = rowInsert("Task", "tskTaskIdMain, tskStatus, tskShort, tskPriority, tskTextIdProblem, tskDateEntered, tskDateTarget", "'$id$', '-', '" & myShortLine & "', " & mailInPriority & ", '" & myTextId & "',#" & Format(Now(), "MM\/dd\/yyyy HH:mm:ss") & "#, #" & Format(Now().AddMinutes(defaultTargetTime), "MM\/dd\/yyyy HH:mm:ss") & "#")
 
 		' The column list and the value list grow in step, so each optional forced column stays
 		' paired with its value.
-		myTaskC = "mtiTaskId"
-		myCust = "'" & myTaskID & "'"
+		myColumns = "mtiTaskId"
+		myValues = "'" & myTaskID & "'"
 		If forceCustomer <> "" Then
-			myTaskC += ", mtiCustomerId"
-			myCust += ", '" & sqlifyString(forceCustomer) & "'"
+			myColumns += ", mtiCustomerId"
+			myValues += ", '" & sqlifyString(forceCustomer) & "'"
 		End If
 
 		If forceContract <> "" Then
-			myTaskC += ", mtiContractId"
-			myCust += ", '" & sqlifyString(forceContract) & "'"
+			myColumns += ", mtiContractId"
+			myValues += ", '" & sqlifyString(forceContract) & "'"
 		End If
 
 		If forceSupervisor <> "" Then
-			myTaskC += ", mtiEmployeeIdSupervisor"
-			myCust += ", '" & sqlifyString(forceSupervisor) & "'"
+			myColumns += ", mtiEmployeeIdSupervisor"
+			myValues += ", '" & sqlifyString(forceSupervisor) & "'"
 		End If
 
-		rowInsert("MainTaskInfo", myTaskC, myCust)
+		rowInsert("MainTaskInfo", myColumns, myValues)
 
 	End Sub
 
