@@ -20,11 +20,11 @@ Imports System.Windows.Forms
 '''--------------------------------------------------------------------------------
 Public Class clTestDriver
     ''' <summary>
-    ''' myForm and activeForms are shared, so every driver instance and thread sees the same
-    ''' list of open forms. myForm holds the first form ever registered and is the form SndF
+    ''' firstForm and activeForms are shared, so every driver instance and thread sees the same
+    ''' list of open forms. firstForm holds the first form ever registered and is the form SndF
     ''' gives the focus to.
     ''' </summary>
-    Private Shared myForm As Form
+    Private Shared firstForm As Form
     Private Shared activeForms As Hashtable
     ''' <summary>
     ''' The paths, file numbers and line counter belong to the instance. Start creates a new
@@ -63,12 +63,12 @@ Public Class clTestDriver
     ''' </remarks>
     '''-----------------------------------------------------------------------------------
     Public Shared Sub Start(ByVal _testfilepath As String, ByVal _logfilepath As String)
-        Dim co As New clTestDriver
-        co.testFilePath = _testfilepath
-        co.logFilePath = _logfilepath
+        Dim driver As New clTestDriver
+        driver.testFilePath = _testfilepath
+        driver.logFilePath = _logfilepath
         ' The thread is not a background thread, so the process stays alive until runTest
         ' returns, even after the main form has closed.
-        Dim myThread As New Threading.Thread(AddressOf co.runTest)
+        Dim myThread As New Threading.Thread(AddressOf driver.runTest)
         myThread.Start()
     End Sub
 
@@ -93,7 +93,7 @@ Public Class clTestDriver
     '-----------------------------------------------------------------------------------
     ''' <summary>
     ''' add a Form to the Hashtable active formlist. If it is the first form, it is 
-    ''' used as myForm.Focus() to initialize the application
+    ''' used as firstForm.Focus() to initialize the application
     ''' </summary>
     ''' <param name="_form">Form to be added to the Hashtable</param>
     ''' <remarks>
@@ -125,8 +125,8 @@ Public Class clTestDriver
         End If
         ' Only the first registered form is kept here. It is not replaced when later forms are
         ' added or when it is removed.
-        If IsNothing(myForm) Then
-            myForm = _form
+        If IsNothing(firstForm) Then
+            firstForm = _form
         End If
     End Sub
 
@@ -195,17 +195,17 @@ Public Class clTestDriver
     Private Sub tdLogFull(ByVal _logSev As String, ByVal _msg As String)
         ' Each line reads "yyyyMMdd HHmmss.fff I *Test* message". The milliseconds separate
         ' steps that run about 200 ms apart.
-        Dim wro As String = Format(Now(), "yyyyMMdd HHmmss.fff ")
+        Dim logLine As String = Format(Now(), "yyyyMMdd HHmmss.fff ")
         ' Any severity other than "E" is written as "I".
         If _logSev = "E" Then
-            wro &= "E "
+            logLine &= "E "
         Else
-            wro &= "I "
+            logLine &= "I "
         End If
-        wro &= "*Test*"
-        wro &= " " & _msg
+        logLine &= "*Test*"
+        logLine &= " " & _msg
         ' logFileNr must already be open. runTest opens it before the first log call.
-        PrintLine(logFileNr, wro)
+        PrintLine(logFileNr, logLine)
     End Sub
 
     '-----------------------------------------------------------------------------------
@@ -271,7 +271,7 @@ Public Class clTestDriver
     ''' </summary>
     Private Shared Sub exitApplication()
         If Application.OpenForms.Count > 0 Then
-            Application.OpenForms(0).Invoke(New myDel(AddressOf Application.Exit))
+            Application.OpenForms(0).Invoke(New noArgsDelegate(AddressOf Application.Exit))
         Else
             Application.Exit()
         End If
@@ -329,13 +329,13 @@ Public Class clTestDriver
     ''' Tttt: for testing: trigger the testtester with a command in the testfile.
     ''' </remarks>
     '''-----------------------------------------------------------------------------------
-    Private Sub process1Line(ByVal _line)
+    Private Sub process1Line(ByVal _line As String)
 
         Dim myStrings() As String
         Dim cmd As String
 
         'get command from string and ignore trailing Comment
-        myStrings = Split(CType(_line, String), "#")
+        myStrings = Split(_line, "#")
         cmd = myStrings(0).Trim
         ' Blank and comment-only lines are skipped with no log entry and no 200 ms pause.
         If cmd = "" Then
@@ -353,22 +353,22 @@ Public Class clTestDriver
                 ' to close before the next line is read.
                 Threading.Thread.Sleep(5000)
             Case "SndF" 'Send Form-Name and Form-Level String to SendKeys and simulate Typing to Form
-                checkParCount(3, myStrings.Length, CStr(_line))
+                checkParCount(3, myStrings.Length, _line)
                 doSndF(myStrings(1).Trim, myStrings(2).Trim)
             Case "Text"   'Set a Text in a Controland  Text with Form-Name, Control-Name and String
-                checkParCount(4, myStrings.Length, CStr(_line))
+                checkParCount(4, myStrings.Length, _line)
                 doText(myStrings(1).Trim, myStrings(2).Trim, myStrings(3).Trim)
             Case "Cell"
-                checkParCount(6, myStrings.Length, CStr(_line))
+                checkParCount(6, myStrings.Length, _line)
                 doCell(myStrings(1).Trim, myStrings(2).Trim, myStrings(3).Trim, myStrings(4).Trim, myStrings(5).Trim)
             Case "ClkB"   'Call a Button Click Event with Form-Name and Control-Name
-                checkParCount(3, myStrings.Length, CStr(_line))
+                checkParCount(3, myStrings.Length, _line)
                 doClkB(myStrings(1).Trim, myStrings(2).Trim)
             Case "Slep"   'Sleep the given numer of milli-sec
-                checkParCount(2, myStrings.Length, CStr(_line))
+                checkParCount(2, myStrings.Length, _line)
                 doSlep(myStrings(1).Trim)
             Case "Tttt"   'do testtestertest
-                checkParCount(3, myStrings.Length, CStr(_line))
+                checkParCount(3, myStrings.Length, _line)
                 doTttt(myStrings(1).Trim, myStrings(2).Trim)
             Case Else
                 ' An unknown command word stops the whole script.
@@ -483,8 +483,8 @@ Public Class clTestDriver
         sndForm = findForm("SndF", _form)
 
         'focus the first registered form, on the forms' own thread
-        Dim myMeths As MethodInfo = CType(myForm.GetType.GetMethod("Focus", BindingFlags.Public Or BindingFlags.Instance), MethodInfo)
-        sndForm.Invoke(New myDel(Sub() myMeths.Invoke(myForm, New Object() {})))
+        Dim focusMethod As MethodInfo = firstForm.GetType.GetMethod("Focus", BindingFlags.Public Or BindingFlags.Instance)
+        sndForm.Invoke(New noArgsDelegate(Sub() focusMethod.Invoke(firstForm, New Object() {})))
 
         Application.DoEvents()
         ' SendWait returns only after the keys have been processed, so the next command sees
@@ -622,7 +622,7 @@ Public Class clTestDriver
     ''' </summary>
     '''-----------------------------------------------------------------------------------
     Delegate Sub setCtlTextDelegate(ByVal _cntl As System.Windows.Forms.Control, ByVal _text As String)
-    Delegate Sub myDel()
+    Delegate Sub noArgsDelegate()
     Delegate Sub ctlMethodDelegate(ByVal _form As Form, ByVal _button As String, ByVal _method As String, ByVal _params() As Object)
     ''' <summary>
     ''' This is the Windows Forms DataGrid class, not DataGridView.

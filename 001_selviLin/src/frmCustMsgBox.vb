@@ -55,7 +55,7 @@ Public Class frmCustMsgBox
 
     Private Sub setContents(ByVal _textMain As String, ByVal _textDetail As String, Optional ByVal _title As String = Nothing, Optional ByVal _icon As Icon = Nothing, Optional ByVal _sev As Severity = Severity.none)
         Dim title As String
-        Dim cmd() As String
+        Dim args() As String
 
         ' Must come before severityView or severityHide, which rely on the recorded positions.
         keepPositions()
@@ -64,8 +64,8 @@ Public Class frmCustMsgBox
         txtTextDetail.Text = _textDetail
 
         If _title Is Nothing Then
-            cmd = System.Environment.GetCommandLineArgs
-            title = cmd(0)
+            args = System.Environment.GetCommandLineArgs
+            title = args(0)
             ' Example: "C:\apps\my.tool.exe" or "/apps/my.tool.exe" becomes "my". The path is cut
             ' up to the last backslash or slash, then everything from the first dot.
             title = Regex.Replace(title, "^.*[\\/]", "")

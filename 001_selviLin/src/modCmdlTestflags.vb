@@ -25,24 +25,24 @@ Public Module modCmdlTestflags
         ' Parsing runs once, before the module's members are first used. Index 0 is the program
         ' path, so the loop starts at 1.
         Dim allArgs As String() = Environment.GetCommandLineArgs
-        Dim argc As Integer
-        For argc = 1 To allArgs.Length - 1
+        Dim argIndex As Integer
+        For argIndex = 1 To allArgs.Length - 1
             ' Switches match case-insensitively. Flags are only ever set, never cleared, so order
             ' and repeats do not matter.
-            If allArgs(argc).ToLower = "-to" Then
+            If allArgs(argIndex).ToLower = "-to" Then
                 enabled_To = True
-            ElseIf allArgs(argc).ToLower = "-tcldb" Then
+            ElseIf allArgs(argIndex).ToLower = "-tcldb" Then
                 enabled_TclDB = True
-            ElseIf allArgs(argc).ToLower = "-tdi1" Then
+            ElseIf allArgs(argIndex).ToLower = "-tdi1" Then
                 ' -Tdi1 also turns on text db out and text output.
                 enabled_Tdi1 = True
                 enabled_TclDB = True
                 enabled_To = True
-            ElseIf allArgs(argc).ToLower = "-tdmpdbe" Then
+            ElseIf allArgs(argIndex).ToLower = "-tdmpdbe" Then
                 enabled_TdmpDBe = True
-            ElseIf allArgs(argc).ToLower = "-tdmpdbs" Then
+            ElseIf allArgs(argIndex).ToLower = "-tdmpdbs" Then
                 enabled_TdmpDBs = True
-            ElseIf allArgs(argc).ToLower = "-tauto" Then
+            ElseIf allArgs(argIndex).ToLower = "-tauto" Then
                 ' -Tauto turns on every output switch.
                 enabled_Tauto = True
                 enabled_To = True
@@ -51,8 +51,8 @@ Public Module modCmdlTestflags
                 enabled_TdmpDBs = True
 
                 ' The next argument is the test name and is skipped by the loop.
-                argc += 1
-                If argc < allArgs.Length Then TautoName = allArgs(argc)
+                argIndex += 1
+                If argIndex < allArgs.Length Then TautoName = allArgs(argIndex)
 
                 ' Paths are relative to the working directory. For example, name 3 gives
                 ' ..\..\KLV\test3\t_DbIn.
@@ -60,15 +60,15 @@ Public Module modCmdlTestflags
                 TautoCmdIn = "..\..\KLV\test" & TautoName & "\t_CmdIn"
                 TautoCmdOut = "..\..\KLV\test" & TautoName & "\t_CmdOut"
 
-            ElseIf allArgs(argc).ToLower = "-tdbskr" Then
+            ElseIf allArgs(argIndex).ToLower = "-tdbskr" Then
                 enabled_Tdbskr = True
                 enabled_To = True
 
                 ' The next argument is the name and is skipped by the loop.
-                argc += 1
-                If argc < allArgs.Length Then TdbskrName = allArgs(argc)
+                argIndex += 1
+                If argIndex < allArgs.Length Then TdbskrName = allArgs(argIndex)
             End If
-        Next argc
+        Next argIndex
     End Sub
 
 End Module
