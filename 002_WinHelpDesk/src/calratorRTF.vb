@@ -24,15 +24,6 @@ Namespace calratorRTF
             End Set
         End Property
 
-        Public Property ReadOnlyy() As Boolean
-            Get
-                Return MyBase.ReadOnly
-            End Get
-            Set(ByVal value As Boolean)
-                MyBase.ReadOnly = value
-            End Set
-        End Property
-
     End Class
 
 End Namespace

@@ -565,7 +565,7 @@ Partial Class frmTaskDetail
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.txtbox_Solution.Location = New System.Drawing.Point(72, 232)
         Me.txtbox_Solution.Name = "txtbox_Solution"
-        Me.txtbox_Solution.ReadOnlyy = False
+        Me.txtbox_Solution.ReadOnly = False
         Me.txtbox_Solution.Rtf = "{\rtf1\ansi\ansicpg1252\deff0\deflang1031{\fonttbl{\f0\fnil\fcharset0 Microsoft Sa" & _
             "ns Serif;}}" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "{\*\generator Riched20 5.40.11.2210;}\viewkind4\uc1\pard\f0\fs17 klvRTF\par" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "}" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & Global.Microsoft.VisualBasic.ChrW(0)
         Me.txtbox_Solution.Size = New System.Drawing.Size(368, 96)
@@ -577,7 +577,7 @@ Partial Class frmTaskDetail
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.txtbox_Problem.Location = New System.Drawing.Point(72, 136)
         Me.txtbox_Problem.Name = "txtbox_Problem"
-        Me.txtbox_Problem.ReadOnlyy = False
+        Me.txtbox_Problem.ReadOnly = False
         Me.txtbox_Problem.Rtf = "{\rtf1\ansi\ansicpg1252\deff0\deflang1031{\fonttbl{\f0\fnil\fcharset0 Microsoft Sa" & _
             "ns Serif;}}" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "{\*\generator Riched20 5.40.11.2210;}\viewkind4\uc1\pard\f0\fs17 klvRTF\par" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "}" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & Global.Microsoft.VisualBasic.ChrW(0)
         Me.txtbox_Problem.Size = New System.Drawing.Size(368, 88)

@@ -132,7 +132,7 @@ Partial Class frmWorkUnit
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.rtfBox.Location = New System.Drawing.Point(8, 144)
         Me.rtfBox.Name = "rtfBox"
-        Me.rtfBox.ReadOnlyy = False
+        Me.rtfBox.ReadOnly = False
         Me.rtfBox.Rtf = "{\rtf1\ansi\ansicpg1252\deff0\deflang1031{\fonttbl{\f0\fnil\fcharset0 Microsoft Sa" & _
             "ns Serif;}}" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "{\*\generator Riched20 5.40.11.2210;}\viewkind4\uc1\pard\f0\fs17\par" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "}" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & Global.Microsoft.VisualBasic.ChrW(0)
         Me.rtfBox.Size = New System.Drawing.Size(408, 120)

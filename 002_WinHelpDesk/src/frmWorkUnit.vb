@@ -163,6 +163,6 @@ Public Class frmWorkUnit
     Private Sub blockControlsForReadOnly()
         txt_WorkTime.ReadOnly = True
         txt_Title.ReadOnly = True
-        rtfBox.ReadOnlyy = True
+        rtfBox.ReadOnly = True
     End Sub
 End Class
