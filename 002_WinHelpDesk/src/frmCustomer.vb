@@ -42,7 +42,7 @@ Public Class frmCustomer
     End Sub
 
     Private Sub frmCustomer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        logMsg(3, 6, resGetString("#loadfrmCustomer"))
+        logMsg(logSeverity.sevInfo, logClass.classGUI, resGetString("#loadfrmCustomer"))
 
         Me.Icon = appIcon
 
@@ -77,7 +77,7 @@ Public Class frmCustomer
     End Sub
 
     Private Sub frmCustomer_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        logMsg(3, 6, "frmCustomer: Closing")
+        logMsg(logSeverity.sevInfo, logClass.classGUI, "frmCustomer: Closing")
 
         ' Unregisters the form that nativeInit registered.
         selviLin.clTestDriver.removeForm(Me)
@@ -85,7 +85,7 @@ Public Class frmCustomer
     End Sub
 
     Private Sub grdCustomer_DoubleClick(ByVal sender As Object, ByVal ne As System.EventArgs) Handles grdCustomer.DoubleClick
-        logMsg(3, 6, "frmCustomer: grdCustomer DoubleClick")
+        logMsg(logSeverity.sevInfo, logClass.classGUI, "frmCustomer: grdCustomer DoubleClick")
 
         Dim e As System.Data.DeletedRowInaccessibleException
         Dim et As System.IndexOutOfRangeException
@@ -146,7 +146,7 @@ Public Class frmCustomer
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOk.Click
-        logMsg(3, 6, "frmCustomer: btnOk")
+        logMsg(logSeverity.sevInfo, logClass.classGUI, "frmCustomer: btnOk")
 
         frmHelper.setValues()
         If frmHelper.storeMyChanges() Then
@@ -157,7 +157,7 @@ Public Class frmCustomer
     End Sub
 
     Private Sub btnStore_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStore.Click
-        logMsg(3, 6, "frmCustomer: btnStore")
+        logMsg(logSeverity.sevInfo, logClass.classGUI, "frmCustomer: btnStore")
 
         frmHelper.setValues()
         If Not (frmHelper.storeMyChanges(, , mySort)) Then
@@ -166,7 +166,7 @@ Public Class frmCustomer
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        logMsg(3, 6, "frmCustomer: btnCancel")
+        logMsg(logSeverity.sevInfo, logClass.classGUI, "frmCustomer: btnCancel")
     End Sub
 
     Private Sub grdCustomer_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdCustomer.MouseDown
