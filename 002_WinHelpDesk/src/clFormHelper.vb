@@ -73,7 +73,7 @@ Friend Class clFormHelper
         Dim col As DataGridColumnStyle
         Dim gcol As GridColumnStylesCollection
         Dim remList As Hashtable = New Hashtable
-        Dim lator As IDictionaryEnumerator
+        Dim remIterator As IDictionaryEnumerator
         Dim tableStyleCol As DataGridTableStyle
         Dim passwordtext As DataGridColumnStyle
 
@@ -159,9 +159,9 @@ Friend Class clFormHelper
 
         ' gcol still holds the column collection of the last table style visited, so the collected
         ' read-only columns are removed from that style only.
-        lator = remList.GetEnumerator()
-        While lator.MoveNext()
-            gcol.Remove(remList.Item(lator.Key))
+        remIterator = remList.GetEnumerator()
+        While remIterator.MoveNext()
+            gcol.Remove(remList.Item(remIterator.Key))
         End While
         ' Lays the grid out again for the remaining columns (Mono's grid keeps the old count).
         myGrid.PerformLayout()
@@ -298,8 +298,8 @@ Friend Class clFormHelper
 
             Return True
 
-        Catch exTSRowAct As AppExceptionRowChangedInMeantime
-            MsgBox2Level(resGetString("#errorDbRevision"), exTSRowAct.ToString)
+        Catch exRowChanged As AppExceptionRowChangedInMeantime
+            MsgBox2Level(resGetString("#errorDbRevision"), exRowChanged.ToString)
             Dim dataTbl As DataTable = CType(myGrid.DataSource, DataTable)
 
             dataTbl = selectRows(tableName, _where, , _sort)

@@ -326,7 +326,7 @@ Public Class frmContextMenu
                             ' selection.
                             If keyPress = True Then
                                 If _myGrid.IsSelected(.Row) = False Then
-                                    For count = 0 To CType(table.Rows.Count - 1, Integer)
+                                    For count = 0 To table.Rows.Count - 1
                                         If count <> myHit.Row Then _myGrid.UnSelect(count)
                                     Next
                                     _myGrid.Select(.Row)
@@ -334,7 +334,7 @@ Public Class frmContextMenu
                                 _myGrid.CurrentRowIndex = .Row
                                 rowNumber = .Row
                             Else
-                                For count = 0 To CType(table.Rows.Count - 1, Integer)
+                                For count = 0 To table.Rows.Count - 1
                                     If count <> myHit.Row Then _myGrid.UnSelect(count)
 
                                 Next
@@ -357,7 +357,7 @@ Public Class frmContextMenu
                         If rowNumber.Equals(.Row) = False Then  'a new Line selected
                             If keyPress = True Then
                                 If _myGrid.IsSelected(.Row) = False Then
-                                    For rowCount = 0 To CType(table.Rows.Count - 1, Integer)
+                                    For rowCount = 0 To table.Rows.Count - 1
                                         ' Unlike the cell case, every row is unselected here,
                                         ' including the hit row, before that row is selected
                                         ' again.
@@ -368,7 +368,7 @@ Public Class frmContextMenu
                                 _myGrid.CurrentRowIndex = .Row
                                 rowNumber = .Row
                             Else
-                                For row = 0 To CType(table.Rows.Count - 1, Integer)
+                                For row = 0 To table.Rows.Count - 1
                                     _myGrid.UnSelect(row)
                                 Next
                                 _myGrid.Select(.Row)
@@ -474,13 +474,13 @@ Public Class frmContextMenu
         Dim columnCount As Integer
 
         recordToString = ""
-        For columnCount = 0 To CType(_Table.Columns.Count - 1, Integer)
+        For columnCount = 0 To _Table.Columns.Count - 1
             recordToString += _Table.Columns(columnCount).ColumnName & ", "
         Next
 
-        If CType(_Table.Columns.Count, Integer) > 0 Then recordToString += vbLf
-        For rowCount = 0 To CType(_Table.Rows.Count - 1, Integer)
-            For columnCount = 0 To CType(_Table.Columns.Count - 1, Integer)
+        If _Table.Columns.Count > 0 Then recordToString += vbLf
+        For rowCount = 0 To _Table.Rows.Count - 1
+            For columnCount = 0 To _Table.Columns.Count - 1
                 If _Table.Rows(rowCount)(columnCount) IsNot System.DBNull.Value Then
                     recordToString += CStr(_Table.Rows(rowCount)(columnCount)) & ", "
                 Else
@@ -496,9 +496,9 @@ Public Class frmContextMenu
     ''' </summary>
     Private Function getIDofRow(ByVal _rowOfGrid As Integer, ByVal _columnName As String) As String
 
-        Dim _myTable As DataView = CType(myGrid.DataSource, DataTable).DefaultView
+        Dim myView As DataView = CType(myGrid.DataSource, DataTable).DefaultView
 
-        getIDofRow = _myTable(_rowOfGrid).Row.Item(_columnName)
+        getIDofRow = myView(_rowOfGrid).Row.Item(_columnName)
     End Function
 
 End Class

@@ -122,12 +122,10 @@ Public Class frmIdSelector
 		Dim myGridName As String
 		Dim myFormName As String
 		Dim ts As New DataGridTableStyle
-		Dim colIndx As Integer
-		Dim myArr As ArrayList
+		Dim hiddenCols As ArrayList
 		Dim col As DataGridColumnStyle
 		Dim itm As Object
-		Dim hdr As String
-		Dim wdt As Integer
+		Dim colWidth As Integer
 		Dim tablename As String
 
 		myHide = ("," & _hideColumns & ",")
@@ -140,26 +138,25 @@ Public Class frmIdSelector
 		ts.MappingName = tablename
 		_grid.TableStyles.Clear()
 		_grid.TableStyles.Add(ts)
-		myArr = New ArrayList
+		hiddenCols = New ArrayList
 		For Each col In _grid.TableStyles(0).GridColumnStyles
 			' The match ignores case and spaces after commas. For "empID, empName" the list
 			' becomes ",empID, empName,", and both columns are hidden.
 			If System.Text.RegularExpressions.Regex.IsMatch(myHide, "(?i), *" & col.MappingName & ", *") Then
-				myArr.Add(col)
+				hiddenCols.Add(col)
 			Else
-				hdr = resGetString("#col_" & col.MappingName)
-				col.HeaderText = hdr
+				col.HeaderText = resGetString("#col_" & col.MappingName)
 				' The key is the form name joined to the column name, as in
 				' "frmIdSelectorempShort". A stored width of 0 or less keeps the default.
-				wdt = getConfigInt("columnwidth", myFormName & col.MappingName)
-				If wdt > 0 Then
-					col.Width = wdt
+				colWidth = getConfigInt("columnwidth", myFormName & col.MappingName)
+				If colWidth > 0 Then
+					col.Width = colWidth
 				End If
 			End If
 		Next
 		' Removal waits until here because removing inside the loop above would change the
 		' collection being enumerated.
-		For Each itm In myArr
+		For Each itm In hiddenCols
 			_grid.TableStyles(0).GridColumnStyles.Remove(itm)
 		Next
 

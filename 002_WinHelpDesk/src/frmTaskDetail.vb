@@ -76,7 +76,7 @@ Public Class frmTaskDetail
 
         Call logMsg(logSeverity.sevTest, LogClass.classTest, resGetString("#loadfrmTaskDetail", Nothing, Nothing, Nothing, Nothing, Nothing))
 
-        exsistingInit(myRow)
+        existingInit(myRow)
 
         myInit()
 
@@ -237,7 +237,7 @@ Public Class frmTaskDetail
 
     End Sub
 
-    Private Sub exsistingInit(ByVal _myRow As DataRow)
+    Private Sub existingInit(ByVal _myRow As DataRow)
 
         Dim dt As DataTable
         Dim r2 As DataRow
@@ -325,7 +325,7 @@ Public Class frmTaskDetail
                 If r2.Item("mtiRev") IsNot DBNull.Value Then
                     rowValues.setMainRev(CInt(r2.Item("mtiRev")))
                 Else
-                    rowValues.setMainRev(CInt("0"))
+                    rowValues.setMainRev(0)
                 End If
 
             Next
@@ -355,7 +355,7 @@ Public Class frmTaskDetail
             ' The loaded task becomes the parent of the new sub-ticket, and the main ID is
             ' inherited from it.
             rowValues.setParentTaskNr(CStr(.Item("tskTaskID")))
-            ' There is no DBNull check here, unlike exsistingInit, so the loaded row must have a
+            ' There is no DBNull check here, unlike existingInit, so the loaded row must have a
             ' main task ID.
             rowValues.setMainTaskNr(CStr(.Item("tskTaskIDMain")))
 
@@ -399,7 +399,7 @@ Public Class frmTaskDetail
                 If r2.Item("mtiRev") IsNot DBNull.Value Then
                     rowValues.setMainRev(CInt(r2.Item("mtiRev")))
                 Else
-                    rowValues.setMainRev(CInt("0"))
+                    rowValues.setMainRev(0)
                 End If
 
             Next
@@ -745,15 +745,15 @@ Public Class frmTaskDetail
 
         frmHelper.setValues()
 
-        Dim wrkFrm As frmWorkUnit
+        Dim workUnitForm As frmWorkUnit
         ' The first character of txt_Status is the flag written by showStatus, and F means closed.
         ' An empty txt_Status would make Substring throw.
-        wrkFrm = New frmWorkUnit(rowValues.getTaskNr(), txt_Status.Text.Substring(0, 1) = "F")
+        workUnitForm = New frmWorkUnit(rowValues.getTaskNr(), txt_Status.Text.Substring(0, 1) = "F")
 
-        wrkFrm.ShowDialog(Me)
-        wrkFrm.Dispose()
+        workUnitForm.ShowDialog(Me)
+        workUnitForm.Dispose()
 
-        If wrkFrm.DialogResult = DialogResult.OK Then
+        If workUnitForm.DialogResult = DialogResult.OK Then
             fillWorkUnit(rowValues.getTaskNr())
         End If
 
@@ -777,16 +777,16 @@ Public Class frmTaskDetail
         If grd_WorkUnit.CurrentRowIndex >= 0 Then
 
             Dim dv As DataView
-            Dim wrkFrm As frmWorkUnit
+            Dim workUnitForm As frmWorkUnit
             Dim wuFirst As String
 
-            dv = CType(CType(grd_WorkUnit.DataSource, DataTable).DefaultView, DataView)
+            dv = CType(grd_WorkUnit.DataSource, DataTable).DefaultView
             ' The row is taken from the table's DefaultView by grid position.
             wuFirst = CStr(dv(grd_WorkUnit.CurrentRowIndex).Row("wunWorkUnitID"))
-            wrkFrm = New frmWorkUnit(rowValues.getTaskNr(), wuFirst, txt_Status.Text.Substring(0, 1) = "F")
+            workUnitForm = New frmWorkUnit(rowValues.getTaskNr(), wuFirst, txt_Status.Text.Substring(0, 1) = "F")
 
-            wrkFrm.ShowDialog(Me)
-            wrkFrm.Dispose()
+            workUnitForm.ShowDialog(Me)
+            workUnitForm.Dispose()
 
             ' The grid is refilled whatever the dialog returned, and then the same work unit is
             ' selected again.
@@ -807,13 +807,7 @@ Public Class frmTaskDetail
     Private Sub storeAllChanges()
 
 
-        Dim UndefinedValueException As New System.NullReferenceException
-
-        Dim usedUpsrtAttr As String = ""
-
-
-        Dim sqlException As OleDbException
-        Dim rowException As AppExceptionRowChangedInMeantime
+        Dim updSetString As String = ""
 
         Try
 
@@ -850,7 +844,7 @@ Public Class frmTaskDetail
                 End If
 
                 ' This is the start of the SET clause that getUpdateString extends.
-                usedUpsrtAttr = " "
+                updSetString = " "
 
             Else
 
@@ -896,31 +890,29 @@ Public Class frmTaskDetail
             ' New task and update task use the tow tables Task and MainTaskInfo. the update part
             ' is identical but the insert of specifical sql values. insert -> setup were needed (done many lines before)
             ' update part 
-            usedUpsrtAttr &= getUpdateString()
+            updSetString &= getUpdateString()
 
             '------------------------------------
             ' general part
 
             If txt_Status.Text.Substring(0, 1) = "F" Then
                 If txt_Finish.Text = "" Then
-                    usedUpsrtAttr &= ", tskDateFinished = #" & Format(Now(), "MM\/dd\/yyyy HH:mm:ss") & "#"
+                    updSetString &= ", tskDateFinished = #" & Format(Now(), "MM\/dd\/yyyy HH:mm:ss") & "#"
                 End If
             End If
 
             'finaly update task table itself
-            modDB.rowUpdate("Task", rowValues.getTaskNr, rowValues.getRevNr, usedUpsrtAttr)
+            modDB.rowUpdate("Task", rowValues.getTaskNr, rowValues.getRevNr, updSetString)
             rowValues.setRevNr(rowValues.getRevNr + 1)
 
         Catch ex As OleDbException
-            sqlException = CType(ex, OleDbException)
-
             ' A failed store of a new ticket removes the Task row that insertTask already created,
             ' so there is no row to reload and the ticket stays new.
             If rowValues.getNewTask() Then
                 modDB.rowDelete("Task", rowValues.getTaskNr(), rowValues.getRevNr())
                 MsgBox2Level(resGetString("#errorDbUpdate"), ex.ToString)
             Else
-                exsistingInit(frmHelper.getConRow(Me))
+                existingInit(frmHelper.getConRow(Me))
             End If
 
             ' Rebuilds the form from the reloaded row. Both RTF boxes are cleared and, for an
@@ -928,9 +920,7 @@ Public Class frmTaskDetail
             Call myInit()
 
         Catch ex As AppExceptionRowChangedInMeantime
-            rowException = CType(ex, AppExceptionRowChangedInMeantime)
-
-            exsistingInit(frmHelper.getConRow(Me))
+            existingInit(frmHelper.getConRow(Me))
 
             Call myInit()
 

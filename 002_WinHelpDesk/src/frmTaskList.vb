@@ -93,11 +93,10 @@ Public Class frmTaskList
                 Dim ShowSelText As String = valuesSplitted(0)
                 ' A label starting with "#" is a resource key and is replaced by its text.
                 If ShowSelText.Substring(0, 1) = "#" Then ShowSelText = resGetString(ShowSelText, Nothing, Nothing, Nothing, Nothing, Nothing)
-                Dim ConfigString As String = Values
                 Dim SelectCombi As clFormHelper.ComboHelper
                 ' The config key is appended as the last field so btnOK_Click can save which view
                 ' was in use.
-                SelectCombi = New clFormHelper.ComboHelper(ShowSelText, ConfigString & "|" & Selects)
+                SelectCombi = New clFormHelper.ComboHelper(ShowSelText, Values & "|" & Selects)
                 choiceSelect.Items.Add(SelectCombi)
             Next
         End If
@@ -494,9 +493,9 @@ Public Class frmTaskList
 
     Private Sub mnu_About_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_About.Click
         Dim version As String
-        Dim myAss As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim twos As String = myAss.FullName
-        version = twos.Split(",")(1).Substring(9)
+        Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+        Dim assemblyName As String = myAssembly.FullName
+        version = assemblyName.Split(",")(1).Substring(9)
         Dim beta As String = ""
         If betaVersion Then
             beta = resGetString("#aboutBetaLimit", _
@@ -509,15 +508,11 @@ Public Class frmTaskList
     End Sub
 
     Private Sub mnu_Homepage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_Homepage.Click
-        Dim myProcess As New Process
-        myProcess.EnableRaisingEvents = False
         System.Diagnostics.Process.Start _
           ("IExplore.exe", "http://www.vendor.example")
     End Sub
 
     Private Sub mnu_Support_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_Support.Click
-        Dim myProcess As New Process
-        myProcess.EnableRaisingEvents = False
         System.Diagnostics.Process.Start _
           ("IExplore.exe", "http://forum.vendor.example/viewforum.php?f=21")
     End Sub

@@ -38,7 +38,7 @@ Partial Class frmTaskTree
         TreeView1.Sorted = True
 
         Dim tnMain As New TreeNode
-        Dim tdt As DataTable = CType(myGrid.DataSource, DataTable)
+        Dim taskTbl As DataTable = CType(myGrid.DataSource, DataTable)
         ' CurrentRowIndex counts rows in the grid's DefaultView, which can be sorted or filtered,
         ' so it is read through the view, not Rows.
         Dim drow As DataRow = CType(CType(myGrid.DataSource, DataTable).DefaultView.Item(myGrid.CurrentRowIndex).Row, DataRow)
@@ -51,12 +51,12 @@ Partial Class frmTaskTree
             tnMain = New TreeNode(drow("tskShort"))
             tnMain.Tag = drow
             ' Quotes are doubled so an ID with an apostrophe keeps the filter text valid.
-            tdt = selectRows("Task", "tskTaskIDMain = '" & Replace(CStr(drow("tskTaskID")), "'", "''") & "'", "", "tskTaskID", "")
+            taskTbl = selectRows("Task", "tskTaskIDMain = '" & Replace(CStr(drow("tskTaskID")), "'", "''") & "'", "", "tskTaskID", "")
         Else
-            tdt = selectRows("Task", "tskTaskID = '" & Replace(myTskMain, "'", "''") & "'", "", "", "")
-            tnMain = New TreeNode(tdt.Rows(0)("tskShort"))
-            tnMain.Tag = tdt.Rows(0)
-            tdt = selectRows("Task", "tskTaskIDMain = '" & Replace(myTskMain, "'", "''") & "'", "", "tskTaskID", "")
+            taskTbl = selectRows("Task", "tskTaskID = '" & Replace(myTskMain, "'", "''") & "'", "", "", "")
+            tnMain = New TreeNode(taskTbl.Rows(0)("tskShort"))
+            tnMain.Tag = taskTbl.Rows(0)
+            taskTbl = selectRows("Task", "tskTaskIDMain = '" & Replace(myTskMain, "'", "''") & "'", "", "tskTaskID", "")
         End If
         Me.TreeView1.BeginUpdate()
         Me.TreeView1.Nodes.Clear()
@@ -65,7 +65,7 @@ Partial Class frmTaskTree
         Dim tn As New Hashtable
 
         Dim myCurrentNode As TreeNode
-        For Each drow In tdt.Rows
+        For Each drow In taskTbl.Rows
             With drow
                 tn.Add(.Item("tskTaskID"), New TreeNode(.Item("tskShort")))
                 tn.Item(.Item("tskTaskID")).Tag = drow
@@ -83,12 +83,12 @@ Partial Class frmTaskTree
         ' may come after its children in the row order.
         For Each dKey As DictionaryEntry In tn
             Dim dr As DataRow = tn.Item(dKey.Key).Tag
-            Dim mr As DataRow = tnMain.Tag
+            Dim mainRow As DataRow = tnMain.Tag
             If Not dr.Item("tskTaskID") = dr.Item("tskTaskIDMain") Then
-                If dr.Item("tskTaskIDSuper").Equals(mr.Item("tskTaskID")) Then
-                    ' The main row is part of tdt because its own tskTaskIDMain equals its
+                If dr.Item("tskTaskIDSuper").Equals(mainRow.Item("tskTaskID")) Then
+                    ' The main row is part of taskTbl because its own tskTaskIDMain equals its
                     ' tskTaskID, so its node is in the table.
-                    tn.Item(mr.Item("tskTaskID")).Nodes.Add(tn.Item(dKey.Key))
+                    tn.Item(mainRow.Item("tskTaskID")).Nodes.Add(tn.Item(dKey.Key))
                 Else
                     tn.Item(dr.Item("tskTaskIDSuper")).Nodes.Add(tn.Item(dKey.Key))
                 End If
@@ -120,13 +120,13 @@ Partial Class frmTaskTree
     Private Function openDetail(Optional ByVal _new As Boolean = False)
         Dim myNode As TreeNode = TreeView1.SelectedNode
         Dim myRow As DataRow = myNode.Tag
-        Dim tdt As DataTable = CType(myGrid.DataSource, DataTable)
+        Dim taskTbl As DataTable = CType(myGrid.DataSource, DataTable)
         Dim i As Integer
         ' Moves the grid's current row to the chosen ticket so that myInit rebuilds the tree
         ' around it; if several rows match, the last one wins. CurrentRowIndex counts rows of
         ' the grid's DefaultView, so the view is searched.
-        For i = 0 To tdt.DefaultView.Count - 1
-            If myRow("tskTaskID").Equals(tdt.DefaultView(i).Item("tskTaskID")) Then
+        For i = 0 To taskTbl.DefaultView.Count - 1
+            If myRow("tskTaskID").Equals(taskTbl.DefaultView(i).Item("tskTaskID")) Then
                 myGrid.CurrentRowIndex = i
             End If
         Next
