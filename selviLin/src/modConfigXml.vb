@@ -17,7 +17,6 @@ Module modConfigXml
     Private key As String = ""
     Private item As String = ""
     Private value As String = ""
-    Private txtreader As XmlTextReader = Nothing
     Private reader As XmlValidatingReader = Nothing
     Private m_success As Boolean = True
     Private input As String
@@ -213,10 +212,10 @@ Module modConfigXml
         Return input
     End Function
 
-    Private Function decryptAss()
+    Private Function decryptFile()
 
     End Function
-    Private Function encryptAss(ByVal inName As String, ByVal outName As String, ByVal rijnKey As Byte(), ByVal rijnIV As Byte())
+    Private Function encryptFile(ByVal inName As String, ByVal outName As String, ByVal rijnKey As Byte(), ByVal rijnIV As Byte())
         Dim inFs As FileStream = New FileStream(inName, FileMode.Open, FileAccess.Read)
         Dim outFs As FileStream = New FileStream(outName, FileMode.OpenOrCreate, FileAccess.Write)
         outFs.SetLength(0)
