@@ -284,12 +284,10 @@ Friend Class clFormHelper
                 Optional ByVal _where As String = "", _
                 Optional ByVal _sort As String = "") As Boolean
         Try
-            Dim dataTbl As DataTable = CType(myGrid.DataSource, DataTable)
-
             ' Changes are stored first and the table is reloaded afterwards, so the grid shows
             ' what the database now holds, filtered by _where and sorted by _sort.
             storeAllChanges(tableName, CType(myGrid.DataSource, DataTable))
-            dataTbl = selectRows(tableName, _where, , _sort)
+            Dim dataTbl As DataTable = selectRows(tableName, _where, , _sort)
             ' This is set after every reload so that the rebound table rejects an empty cusShort.
             If tableName.Equals("Customer") Then : dataTbl.Columns("cusShort").AllowDBNull = False
             End If
@@ -300,18 +298,14 @@ Friend Class clFormHelper
 
         Catch exRowChanged As AppExceptionRowChangedInMeantime
             MsgBox2Level(resGetString("#errorDbRevision"), exRowChanged.ToString)
-            Dim dataTbl As DataTable = CType(myGrid.DataSource, DataTable)
-
-            dataTbl = selectRows(tableName, _where, , _sort)
+            Dim dataTbl As DataTable = selectRows(tableName, _where, , _sort)
             If tableName.Equals("Customer") Then : dataTbl.Columns("cusShort").AllowDBNull = False
             End If
             bindReloaded(dataTbl)
             Return False
         Catch exOleDb As OleDb.OleDbException
             MsgBox2Level(resGetString("#errorDbUpdate"), exOleDb.ToString)
-            Dim dataTbl As DataTable = CType(myGrid.DataSource, DataTable)
-
-            dataTbl = selectRows(tableName, _where, , _sort)
+            Dim dataTbl As DataTable = selectRows(tableName, _where, , _sort)
             If tableName.Equals("Customer") Then : dataTbl.Columns("cusShort").AllowDBNull = False
             End If
             bindReloaded(dataTbl)

@@ -1017,7 +1017,7 @@ Public Class frmTaskDetail
                 r = r & "'" & escapeQuotes(rowValues.getContractNr) & "', "
             End If
         Catch ex As NullReferenceException
-            UndefinedValueException = CType(ex, NullReferenceException)
+            UndefinedValueException = ex
             rowValues.setContractNr("null")
             r = r & "null, "
         End Try
@@ -1030,7 +1030,7 @@ Public Class frmTaskDetail
                 r = r & "'" & escapeQuotes(rowValues.getSupervisorNr) & "'"
             End If
         Catch ex As NullReferenceException
-            UndefinedValueException = CType(ex, NullReferenceException)
+            UndefinedValueException = ex
             rowValues.setSupervisorNr("null")
             r = r & "null"
         End Try
