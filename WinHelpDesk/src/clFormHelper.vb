@@ -921,14 +921,11 @@ Friend Class clFormHelper
 
     Public Function getEmpNr(ByVal frm As frmTaskDetail)
 
-        Dim myEx As New NullReferenceException
-
         Try
             ' With no employee selected, SelectedItem is Nothing, the cast yields Nothing and .ref
             ' throws, so that case returns "".
             Return CType(frm.cmb_Employee.SelectedItem, ComboHelper).ref
         Catch ex As NullReferenceException
-            myEx = ex
             Return ""
         End Try
 

@@ -995,8 +995,6 @@ Public Class frmTaskDetail
     'Atributes when ticket is a main ticket
     Private Function newMainInsert() As String
 
-        Dim UndefinedValueException As New System.NullReferenceException
-
         Dim r As String
 
         ' In VB a string compared with = Nothing is also True for an empty string.
@@ -1017,7 +1015,6 @@ Public Class frmTaskDetail
                 r = r & "'" & escapeQuotes(rowValues.getContractNr) & "', "
             End If
         Catch ex As NullReferenceException
-            UndefinedValueException = ex
             rowValues.setContractNr("null")
             r = r & "null, "
         End Try
@@ -1030,7 +1027,6 @@ Public Class frmTaskDetail
                 r = r & "'" & escapeQuotes(rowValues.getSupervisorNr) & "'"
             End If
         Catch ex As NullReferenceException
-            UndefinedValueException = ex
             rowValues.setSupervisorNr("null")
             r = r & "null"
         End Try
